@@ -319,12 +319,6 @@ Partial Public Class DiagramControl
         outline_pen.Dispose()
         selected_brush.Dispose()
     End Sub
-    ''' <summary>
-    ''' An off-screen diagram shared by all instances. It is reused to render each arrowhead
-    ''' preview.
-    ''' </summary>
-    Private Shared _hidden As Diagram
-
     Private Sub _connectorList_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles _connectorList.DrawItem
         Try
             ' The index is -1 when the list has no items.
@@ -417,7 +411,7 @@ Partial Public Class DiagramControl
     Private Function GetAppPath() As String
         Dim i As Integer = 0
         Dim Laenge As Integer
-        Dim String1 As String = System.Reflection.Assembly.GetExecutingAssembly.Location
+        Dim String1 As String = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace(IO.Path.DirectorySeparatorChar, "\")
 
         Do
             i = InStr(i + 1, String1, "\", CompareMethod.Text)

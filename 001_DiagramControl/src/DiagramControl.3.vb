@@ -66,9 +66,9 @@ Partial Public Class DiagramControl
         newNode.HyperLink = newTag.Guid
         newNode.Text = newTag.Name
         newNode.Tag = newTag
+        newNode.Shape = news()
         newNode.Shape.Id = newTag.Guid
 
-        newNode.Shape = news()
 
         newNode.Brush = New MindFusion.Drawing.SolidBrush(Color.White)
         newNode.ShadowOffsetX = 0
@@ -282,7 +282,7 @@ Partial Public Class DiagramControl
         Save_Data()
 
 
-        Save_ImageFile(ApplikationNr, TempFilePath & "Architekturfile.jpg")
+        Save_ImageFile(ApplikationNr, bildname)
 
         ' Dirty is only reset if every step above finished without an exception.
         Diagram1.Dirty = False

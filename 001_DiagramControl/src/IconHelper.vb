@@ -29,7 +29,7 @@ Public Class IconHelper
         icon = ""
 
         Try
-            ds.ReadXml(ApplicationPath() & "icons\komponenten.xml")
+            ds.ReadXml(ApplicationPath() & "Icons\komponenten.xml")
 
             ' Rows must come parent first, since each row hangs under the most recently added
             ' top-level or second-level node.
@@ -39,7 +39,7 @@ Public Class IconHelper
                     liste = tv.Nodes.Add(r("Bezeichnung"))
                     If r("Icon") <> "" Then
                         icon = ApplicationPath() & "Icons\" + r("Icon")
-                        Dim bitmapper As Bitmap = New Bitmap(icon)
+                        Dim bitmapper As Bitmap = New Bitmap(icon.Replace("\", IO.Path.DirectorySeparatorChar))
                         imglst.Images.Add(bitmapper)
                         ' With three images before the add, Count becomes 4 and the node gets
                         ' index 3.
@@ -53,7 +53,7 @@ Public Class IconHelper
                     unterliste = liste.Nodes.Add(r("Bezeichnung"))
                     If r("Icon") <> "" Then
                         icon = ApplicationPath() & "Icons\" + r("Icon")
-                        Dim bitmapper As Bitmap = New Bitmap(icon)
+                        Dim bitmapper As Bitmap = New Bitmap(icon.Replace("\", IO.Path.DirectorySeparatorChar))
                         imglst.Images.Add(bitmapper)
                         unterliste.ImageIndex = imglst.Images.Count - 1
                         unterliste.SelectedImageIndex = imglst.Images.Count - 1
@@ -63,7 +63,7 @@ Public Class IconHelper
                     unterliste = liste.Nodes.Add(r("Bezeichnung"))
                     If r("Icon") <> "" Then
                         icon = ApplicationPath() & "Icons\" + r("Icon")
-                        Dim bitmapper As Bitmap = New Bitmap(icon)
+                        Dim bitmapper As Bitmap = New Bitmap(icon.Replace("\", IO.Path.DirectorySeparatorChar))
                         imglst.Images.Add(bitmapper)
                         unterliste.ImageIndex = imglst.Images.Count - 1
                         unterliste.SelectedImageIndex = imglst.Images.Count - 1
@@ -77,7 +77,7 @@ Public Class IconHelper
                         ' Only leaf rows survive a bad image file; a failure in any other branch
                         ' ends the whole load in the outer Catch, keeping the nodes built so far.
                         Try
-                            Dim bitmapper As Bitmap = New Bitmap(icon)
+                            Dim bitmapper As Bitmap = New Bitmap(icon.Replace("\", IO.Path.DirectorySeparatorChar))
 
                             imglst.Images.Add(bitmapper)
 
@@ -107,7 +107,7 @@ Public Class IconHelper
     End Sub
     Public Function Load_Backgroundimage(ByVal imagename As String) As Image
         ' The bitmap keeps its file open until the caller disposes it.
-        Dim bitmapper As Bitmap = New Bitmap(ApplicationPath() & "Icons\Background_Images\" & imagename)
+        Dim bitmapper As Bitmap = New Bitmap((ApplicationPath() & "Icons\Background_Images\" & imagename).Replace("\", IO.Path.DirectorySeparatorChar))
         Return bitmapper
     End Function
     Public Function Background_Images(ByRef cb)

@@ -6,11 +6,11 @@ namespace ITSM_Reporting.My
     internal static class MySettingsProperty
     {
         [System.ComponentModel.Design.HelpKeyword("My.Settings")]
-        internal static global::ITSM_Reporting.My.MySettings Settings
+        internal static global::DiagramControl.My.MySettings Settings
         {
             get
             {
-                return global::ITSM_Reporting.My.MySettings.Default;
+                return global::DiagramControl.My.MySettings.Default;
             }
         }
     }

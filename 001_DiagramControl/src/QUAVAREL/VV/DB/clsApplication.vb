@@ -1,0 +1,4 @@
+Namespace QUAVAREL.VV.DB
+    Public Class clsApplication
+    End Class
+End Namespace

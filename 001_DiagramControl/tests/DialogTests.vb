@@ -1,0 +1,39 @@
+Imports DiagramControl
+
+Public Class DialogTests
+    <Fact>
+    Sub J7_Object_attributes_OK_takes_name_description_and_typed_rows()
+        Dim tag As New ShapeTagData("Webserver")
+        WhenShown(Of frmDescription)(
+            Sub(f)
+                f.txtName.Text = "Web 1"
+                f.txtDescription.Text = "DMZ"
+                f.TabControl1.SelectedTab = f.TabPage3
+                Application.DoEvents()
+                f.c1db.CurrentCell = f.c1db.Rows(f.c1db.NewRowIndex).Cells(1)
+                f.c1db.BeginEdit(True)
+                f.c1db.EditingControl.Text = "ORA1"
+                f.c1db.NotifyCurrentCellDirty(True)
+                f.c1db.EndEdit()
+                f.btnOK.PerformClick()
+            End Sub)
+        Assert.Equal("Web 1", tag.Edit_Attributes())
+        Assert.Equal("Web 1", tag.Name)
+        Assert.Equal("DMZ", tag.Description)
+        Assert.Equal("ORA1", tag.DB.Rows(0)("DBName"))
+    End Sub
+
+    <Fact>
+    Sub J7_Object_attributes_Abbruch_keeps_name_and_description()
+        Dim tag As New ShapeTagData("Webserver") With {.Description = "alt"}
+        WhenShown(Of frmDescription)(
+            Sub(f)
+                f.txtName.Text = "Web 1"
+                f.txtDescription.Text = "neu"
+                f.btnCancel.PerformClick()
+            End Sub)
+        Assert.Equal("Webserver", tag.Edit_Attributes())
+        Assert.Equal("Webserver", tag.Name)
+        Assert.Equal("alt", tag.Description)
+    End Sub
+End Class

@@ -1,0 +1,69 @@
+Imports MindFusion.Diagramming
+
+Public Class EditorTests
+    <Fact>
+    Sub J1_Init_Diagram_sets_up_tree_connectors_library_and_background()
+        Dim c = NewControl()
+        Assert.Equal({"Infrastruktur", "Software", "Integration"}, c.TreeObjekte.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.True(c.TreeObjekte.Nodes(0).Nodes(0).Nodes.Count > 0)
+        Assert.Equal(New Size(48, 48), c.ImageList2.ImageSize)
+        Assert.Equal(c.ImageList1.Images.Count, c.ImageList2.Images.Count)
+        Assert.Equal(17, CType(Field(c, "_connectorList"), ListBox).Items.Count)
+        Assert.Contains(c.ShapeListBox1.Shapes, Function(s) s.DisplayName = "Textbox")
+        Assert.Contains("Background_Image2.png", c.ToolStripComboBox1.Items.Cast(Of String))
+        Assert.Equal(700, c.Diagram1.BackgroundImage.Height)
+        Assert.Equal(0, c.Diagram1.Nodes.Count)
+        Assert.False(c.Diagram1.Dirty)
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J3_Component_dropped_from_the_tree_becomes_a_node_with_icon_name_and_guid()
+        Dim c = NewControl()
+        Dim component = c.TreeObjekte.Nodes(0).Nodes(0).Nodes(1)
+        Raise(c.TreeObjekte, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, component.Bounds.X + 2, component.Bounds.Y + 2, 0))
+        Assert.Same(component, c.TreeObjekte.SelectedNode)
+        Dim screen = c.DiagramView1.PointToScreen(New Point(200, 150))
+        Raise(c.DiagramView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.Text, component.ToString), 1, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Dim node = CType(c.Diagram1.Nodes(0), ShapeNode)
+        Assert.Equal(component.Text, node.Text)
+        Assert.Equal(48, node.Image.Width)
+        Assert.True(Guid.TryParse(node.HyperLink, Nothing))
+        Assert.Equal(node.HyperLink, node.Shape.Id)
+        Assert.Equal(node.HyperLink, CType(node.Tag, Global.DiagramControl.ShapeTagData).Guid)
+        Assert.True(c.Diagram1.Dirty)
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J18_Background_choice_loads_the_file_and_stops_drawing()
+        Dim c = NewControl()
+        c.ToolStripComboBox1.SelectedItem = "Background_Image3.png"
+        Assert.Equal(New Size(1400, 900), c.Diagram1.BackgroundImage.Size)
+        c.ToolStripComboBox1.PerformClick()
+        Assert.Equal(Behavior.DoNothing, c.DiagramView1.Behavior)
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J19_Connector_list_and_style_set_new_links_and_draw_previews()
+        Dim c = NewControl()
+        Dim list = CType(Field(c, "_connectorList"), ListBox)
+        list.SelectedIndex = 13
+        Assert.Equal(ArrowHead.Rhombus, c.Diagram1.LinkHeadShape)
+        CType(Field(c, "_connectorTypeCombo"), ComboBox).SelectedIndex = 2
+        Assert.Equal(LinkStyle.Cascading, c.Diagram1.LinkStyle)
+        Assert.Equal(3S, c.Diagram1.LinkSegments)
+        Using bmp As New Bitmap(170, 32), g = Graphics.FromImage(bmp)
+            Raise(list, "OnDrawItem", New DrawItemEventArgs(g, list.Font, New Rectangle(0, 0, 170, 32), 1, DrawItemState.None))
+            Dim dark = 0
+            For x = 3 To 26
+                For y = 4 To 27
+                    If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+                Next
+            Next
+            Assert.True(dark > 5, "the preview shows the link and its head")
+        End Using
+        Close(c)
+    End Sub
+End Class
