@@ -42,6 +42,26 @@ Module Host
         nr += 1
         Return nr
     End Function
+
+    '''<summary>Drops a component of the symbol tree on the canvas at a client point, as a drag from the tree does.</summary>
+    Function Drop(c As Global.DiagramControl.DiagramControl, component As TreeNode, x As Integer, y As Integer) As MindFusion.Diagramming.ShapeNode
+        c.TreeObjekte.SelectedNode = component
+        Dim screen = c.DiagramView1.PointToScreen(New Point(x, y))
+        Raise(c.DiagramView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.Text, component.ToString), 1, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Return CType(c.Diagram1.Nodes(c.Diagram1.Nodes.Count - 1), MindFusion.Diagramming.ShapeNode)
+    End Function
+
+    '''<summary>Reads the database behind the control directly.</summary>
+    Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Using cn As New SqlClient.SqlConnection(Environment.GetEnvironmentVariable("DIAGRAM_CONNECTION")), da As New SqlClient.SqlDataAdapter(sql, cn)
+            For i = 0 To values.Length - 1
+                da.SelectCommand.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Dim t As New DataTable
+            da.Fill(t)
+            Return t
+        End Using
+    End Function
 End Module
 
 ''' <summary>Reaches the control's private fields and the controls' protected event raisers, as a user's input would.</summary>

@@ -80,9 +80,23 @@ Friend Class SqliteStore
     Public Function Run(ByVal sql As String, ByVal params As Dictionary(Of String, Object), ByVal s As TdsSession, ByVal w As TdsWriter, ByVal doneToken As Integer) As Boolean
         ' The client appends SET FMTONLY / NO_BROWSETABLE without a semicolon before them.
         sql = Regex.Replace(sql, "\bSET\s+(FMTONLY|NO_BROWSETABLE)\s+(ON|OFF)\b", ";$0;", RegexOptions.IgnoreCase)
+        ' SET inside sp_executesql lasts until its end, as on SQL Server (the client sends FMTONLY there for KeyInfo reads).
+        Dim fmtOnly As Boolean = s.FmtOnly
+        Dim browse As Boolean = s.Browse
+        Try
+            Return RunStatements(sql, params, s, w, doneToken)
+        Finally
+            If doneToken = &HFF Then
+                s.FmtOnly = fmtOnly
+                s.Browse = browse
+            End If
+        End Try
+    End Function
+
+    Private Function RunStatements(ByVal sql As String, ByVal params As Dictionary(Of String, Object), ByVal s As TdsSession, ByVal w As TdsWriter, ByVal doneToken As Integer) As Boolean
         SyncLock db
             For Each stmt As String In SplitStatements(sql)
-                Dim setting As Match = Regex.Match(stmt, "^SET\s+(\w+)\s+(\w+)$", RegexOptions.IgnoreCase)
+                Dim setting As Match = Regex.Match(stmt, "^SET\s+(\w+)\s+(\w+)", RegexOptions.IgnoreCase)
                 If setting.Success Then
                     Dim isOn As Boolean = setting.Groups(2).Value.ToUpperInvariant() = "ON"
                     Select Case setting.Groups(1).Value.ToUpperInvariant()
@@ -126,12 +140,6 @@ Friend Class SqliteStore
     End Function
 
     Private Sub Execute(ByVal stmt As String, ByVal params As Dictionary(Of String, Object), ByVal s As TdsSession, ByVal w As TdsWriter, ByVal doneToken As Integer)
-        Console.Error.WriteLine("TRACE " & stmt & " fmt=" & s.FmtOnly & " browse=" & s.Browse)
-        If params IsNot Nothing Then
-            For Each p As KeyValuePair(Of String, Object) In params
-                Console.Error.WriteLine("   " & p.Key & " = " & If(TypeOf p.Value Is Byte(), "bytes " & CType(p.Value, Byte()).Length, Convert.ToString(p.Value)))
-            Next
-        End If
         Dim verb As String = Regex.Match(stmt, "^\w+").Value.ToLowerInvariant()
         ' FMTONLY describes results without running anything.
         If s.FmtOnly AndAlso verb <> "select" Then Return
@@ -183,12 +191,18 @@ Friend Class SqliteStore
         For Each c As SqlColumn In cols
             w.I32(0)
             w.U16(If(c.Nullable, 1, 0) Or If(c.Table Is Nothing OrElse c.Identity, 0, 8) Or If(c.Identity, &H10, 0))
-            Select Case c.Kind
+            ' Fixed-size types: the client expects INT4, INT8, BIT, FLT8, DATETIME (no length) for NOT NULL columns.
+            Select Case c.Kind & If(c.Nullable, "", " not null")
                 Case "int" : w.U8(&H26) : w.U8(4)
                 Case "bigint" : w.U8(&H26) : w.U8(8)
                 Case "bit" : w.U8(&H68) : w.U8(1)
                 Case "float" : w.U8(&H6D) : w.U8(8)
                 Case "datetime" : w.U8(&H6F) : w.U8(8)
+                Case "int not null" : w.U8(&H38)
+                Case "bigint not null" : w.U8(&H7F)
+                Case "bit not null" : w.U8(&H32)
+                Case "float not null" : w.U8(&H3E)
+                Case "datetime not null" : w.U8(&H3D)
                 Case "varbinary" : w.U8(&HA5) : w.U16(If(c.MaxLen < 0, &HFFFF, c.MaxLen))
                 Case Else
                     w.U8(&HE7) : w.U16(If(c.MaxLen < 0, &HFFFF, c.MaxLen * 2)) : w.Raw(TdsWriter.Collation)
@@ -226,20 +240,22 @@ Friend Class SqliteStore
         Dim isNull As Boolean = v Is Nothing OrElse IsDBNull(v)
         Select Case c.Kind
             Case "int", "bigint", "bit", "float", "datetime"
-                If isNull Then
-                    w.U8(0)
-                    Return
+                Dim t As New TdsWriter
+                If Not isNull Then
+                    Select Case c.Kind
+                        Case "int" : t.I32(Convert.ToInt32(v))
+                        Case "bigint" : t.I64(Convert.ToInt64(v))
+                        Case "bit" : t.U8(If(Convert.ToInt64(v) <> 0, 1, 0))
+                        Case "float" : t.Raw(BitConverter.GetBytes(Convert.ToDouble(v)))
+                        Case Else
+                            Dim d As DateTime = DateTime.Parse(Convert.ToString(v, CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
+                            t.I32((d.Date - Epoch).Days)
+                            t.I32(CLng(Math.Round(d.TimeOfDay.Ticks * 3 / 100000.0)))
+                    End Select
                 End If
-                Select Case c.Kind
-                    Case "int" : w.U8(4) : w.I32(Convert.ToInt32(v))
-                    Case "bigint" : w.U8(8) : w.I64(Convert.ToInt64(v))
-                    Case "bit" : w.U8(1) : w.U8(If(Convert.ToInt64(v) <> 0, 1, 0))
-                    Case "float" : w.U8(8) : w.Raw(BitConverter.GetBytes(Convert.ToDouble(v)))
-                    Case Else
-                        Dim d As DateTime = DateTime.Parse(Convert.ToString(v, CultureInfo.InvariantCulture), CultureInfo.InvariantCulture)
-                        Dim ticks300 As Long = CLng(Math.Round(d.TimeOfDay.Ticks * 3 / 100000.0))
-                        w.U8(8) : w.I32((d.Date - Epoch).Days) : w.I32(ticks300)
-                End Select
+                ' Only the nullable (INTN etc.) forms carry a length byte.
+                If c.Nullable Then w.U8(CInt(t.Buf.Length))
+                w.Raw(t.Buf.ToArray())
                 Return
         End Select
         Dim b As Byte() = Nothing

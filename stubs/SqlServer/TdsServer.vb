@@ -92,7 +92,6 @@ Friend Class TdsSession
     ' Cuts the token stream into packets and writes them at once.
     Private Sub Send(ByVal w As TdsWriter)
         Dim data As Byte() = w.Buf.ToArray()
-        Console.Error.WriteLine("SEND " & BitConverter.ToString(data, 0, Math.Min(data.Length, 400)))
         Dim out As New MemoryStream
         Dim pos As Integer = 0
         Do
