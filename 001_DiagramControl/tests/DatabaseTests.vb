@@ -2,10 +2,6 @@ Imports DiagramControl
 Imports MindFusion.Diagramming
 
 Public Class DatabaseTests
-    Private Shared Function Component(c As Global.DiagramControl.DiagramControl, i As Integer) As TreeNode
-        Return c.TreeObjekte.Nodes(0).Nodes(0).Nodes(i)
-    End Function
-
     Private Shared Sub Describe(node As ShapeNode, name As String)
         Dim tag = CType(node.Tag, ShapeTagData)
         tag.Name = name

@@ -37,3 +37,21 @@ Public Class DialogTests
         Assert.Equal("alt", tag.Description)
     End Sub
 End Class
+
+Public Class DoubleClickTests
+    <Fact>
+    Sub J7_Double_click_on_a_component_edits_its_attributes_and_renames_the_node()
+        Dim c = NewControl()
+        Dim node = Drop(c, Component(c, 0), 50, 50)
+        Click(c.DiagramView1, 100, 100)
+        WhenShown(Of frmDescription)(
+            Sub(f)
+                f.txtName.Text = "Web 2"
+                f.btnOK.PerformClick()
+            End Sub)
+        Raise(c.DiagramView1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 100, 100, 0))
+        Assert.Equal("Web 2", node.Text)
+        Assert.Equal("Web 2", CType(node.Tag, ShapeTagData).Name)
+        Close(c)
+    End Sub
+End Class

@@ -3,7 +3,9 @@
 ''' </summary>
 Module Host
     Function NewControl(Optional applikationnr As Integer = -1) As Global.DiagramControl.DiagramControl
-        Dim frm As New Form With {.ClientSize = New Size(1000, 650)}
+        Static count As Integer
+        count += 1
+        Dim frm As New Form With {.ClientSize = New Size(1000, 650), .Text = "DiagramTest" & count}
         Dim c As New Global.DiagramControl.DiagramControl With {.Dock = DockStyle.Fill}
         frm.Controls.Add(c)
         frm.Show()
@@ -20,13 +22,13 @@ Module Host
         c.FindForm().Dispose()
     End Sub
 
-    ''' <summary>Runs answer on the first visible form of type T, once a modal loop shows it.</summary>
+    ''' <summary>Runs answer on the first modal form of type T, once its loop shows it.</summary>
     Sub WhenShown(Of T As Form)(answer As Action(Of T))
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
                 For Each f As Form In Application.OpenForms
-                    If TypeOf f Is T AndAlso f.Visible Then
+                    If TypeOf f Is T AndAlso f.Visible AndAlso f.Modal Then
                         timer.Dispose()
                         answer(CType(f, T))
                         Return
@@ -43,7 +45,7 @@ Module Host
         Return nr
     End Function
 
-    '''<summary>Drops a component of the symbol tree on the canvas at a client point, as a drag from the tree does.</summary>
+    ''' <summary>Drops a component of the symbol tree on the canvas at a client point, as a drag from the tree does.</summary>
     Function Drop(c As Global.DiagramControl.DiagramControl, component As TreeNode, x As Integer, y As Integer) As MindFusion.Diagramming.ShapeNode
         c.TreeObjekte.SelectedNode = component
         Dim screen = c.DiagramView1.PointToScreen(New Point(x, y))
@@ -51,7 +53,11 @@ Module Host
         Return CType(c.Diagram1.Nodes(c.Diagram1.Nodes.Count - 1), MindFusion.Diagramming.ShapeNode)
     End Function
 
-    '''<summary>Reads the database behind the control directly.</summary>
+    Function Component(c As Global.DiagramControl.DiagramControl, i As Integer) As TreeNode
+        Return c.TreeObjekte.Nodes(0).Nodes(0).Nodes(i)
+    End Function
+
+    ''' <summary>Reads the database behind the control directly.</summary>
     Function Query(sql As String, ParamArray values As Object()) As DataTable
         Using cn As New SqlClient.SqlConnection(Environment.GetEnvironmentVariable("DIAGRAM_CONNECTION")), da As New SqlClient.SqlDataAdapter(sql, cn)
             For i = 0 To values.Length - 1
@@ -64,7 +70,7 @@ Module Host
     End Function
 End Module
 
-''' <summary>Reaches the control's private fields and the controls' protected event raisers, as a user's input would.</summary>
+''' <summary>Reaches the control's private fields, and gives its controls a user's input through their protected raisers.</summary>
 Module Reach
     Function Field(obj As Object, name As String) As Object
         Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
@@ -73,12 +79,44 @@ Module Reach
         Return obj.GetType().GetField(name, flags).GetValue(obj)
     End Function
 
-    Sub Raise(ctl As Control, method As String, e As EventArgs)
-        Dim m = GetType(Control).GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        If ctl.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing) IsNot Nothing Then
-            m = ctl.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing)
-        End If
-        m.Invoke(ctl, {e})
+    Function NodeType(c As Global.DiagramControl.DiagramControl) As Integer
+        Return CInt(Field(c, "NodeType"))
+    End Function
+
+    Sub Raise(target As Object, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
         Application.DoEvents()
+    End Sub
+
+    Sub Click(view As Control, x As Integer, y As Integer)
+        Raise(view, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        Raise(view, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    Sub DragMouse(view As Control, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer)
+        Raise(view, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x1, y1, 0))
+        Raise(view, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, (x1 + x2) \ 2, (y1 + y2) \ 2, 0))
+        Raise(view, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x2, y2, 0))
+        Raise(view, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0))
+    End Sub
+
+    ''' <summary>Holds the real Shift key, through the X server, while action runs.</summary>
+    Sub WithShift(c As Control, action As Action)
+        c.FindForm().Activate()
+        Xdotool("search --name ^" & c.FindForm().Text & "$ windowfocus --sync")
+        Xdotool("keydown shift")
+        Try
+            action()
+        Finally
+            Xdotool("keyup shift")
+        End Try
+    End Sub
+
+    Private Sub Xdotool(args As String)
+        Shell("xdotool " & args, AppWinStyle.Hide, True)
+        For i = 1 To 5
+            Threading.Thread.Sleep(40)
+            Application.DoEvents()
+        Next
     End Sub
 End Module

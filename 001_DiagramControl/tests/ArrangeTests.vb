@@ -1,0 +1,124 @@
+Imports DiagramControl
+Imports MindFusion.Diagramming
+
+Public Class ArrangeTests
+    Private Shared Function Shapes(c As Global.DiagramControl.DiagramControl, ParamArray boxes As Rectangle()) As ShapeNode()
+        c.ToolStripButton5.PerformClick()
+        For Each b In boxes
+            DragMouse(c.DiagramView1, b.Right, b.Bottom, b.Left, b.Top)
+        Next
+        c.ToolStripButton8.PerformClick()
+        Return c.Diagram1.Nodes.Cast(Of ShapeNode).ToArray()
+    End Function
+
+    <Fact>
+    Sub J12_Vordergrund_and_Hintergrund_change_which_node_is_on_top()
+        Dim c = NewControl()
+        Dim n = Shapes(c, New Rectangle(50, 50, 100, 100), New Rectangle(100, 100, 100, 100))
+        Click(c.DiagramView1, 60, 60)
+        c.InDenVordergrundToolStripMenuItem.PerformClick()
+        Click(c.DiagramView1, 125, 125)
+        Assert.Same(n(0), c.Diagram1.Selection.Nodes.Single())
+        c.InDenHintergrundToolStripMenuItem.PerformClick()
+        Click(c.DiagramView1, 125, 125)
+        Assert.Same(n(1), c.Diagram1.Selection.Nodes.Single())
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J13_Selected_nodes_align_to_the_last_selected_one()
+        Dim c = NewControl()
+        Dim n = Shapes(c, New Rectangle(50, 60, 100, 80), New Rectangle(250, 120, 60, 40), New Rectangle(400, 200, 80, 100))
+        Click(c.DiagramView1, 100, 100)
+        WithShift(c, Sub()
+                         Click(c.DiagramView1, 280, 140)
+                         Click(c.DiagramView1, 440, 250)
+                     End Sub)
+        c.ObenToolStripMenuItem.PerformClick()
+        Assert.All(n, Sub(x) Assert.Equal(CInt(n(2).Bounds.Top), x.Bounds.Top, 3))
+        c.LinksToolStripMenuItem1.PerformClick()
+        Assert.All(n, Sub(x) Assert.Equal(CInt(n(2).Bounds.Left), x.Bounds.Left, 3))
+        Dim right = CInt(n(2).Bounds.Left + n(0).Bounds.Width)
+        c.RechtsToolStripMenuItem.PerformClick()
+        Assert.All(n, Sub(x) Assert.Equal(right, x.Bounds.Right, 3))
+        Dim bottom = CInt(n(2).Bounds.Top + n(0).Bounds.Height)
+        c.UntenToolStripMenuItem.PerformClick()
+        Assert.All(n, Sub(x) Assert.Equal(bottom, x.Bounds.Bottom, 3))
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J14_Copy_and_paste_through_menu_items_and_keys()
+        Dim c = NewControl()
+        Dim original = Drop(c, Component(c, 0), 50, 50)
+        Click(c.DiagramView1, 100, 100)
+        c.KopierenToolStripMenuItem.PerformClick()
+        c.EinfügenToolStripMenuItem.PerformClick()
+        Assert.Equal(2, c.Diagram1.Nodes.Count)
+        Dim pasted = CType(c.Diagram1.Selection.Nodes.Single(), ShapeNode)
+        Assert.NotSame(original, pasted)
+        Assert.Equal(original.Text, pasted.Text)
+        Assert.Equal(original.Bounds.X + 10, pasted.Bounds.X, 3)
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.C))
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.V))
+        Assert.Equal(3, c.Diagram1.Nodes.Count)
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.V))
+        Assert.Equal(4, c.Diagram1.Nodes.Count)
+        c.CopyToolStripMenuItem.PerformClick()
+        c.PasteToolStripMenuItem.PerformClick()
+        Assert.Equal(5, c.Diagram1.Nodes.Count)
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J15_Arrow_keys_nudge_the_selected_node_by_one_unit()
+        Dim c = NewControl()
+        Dim node = Drop(c, Component(c, 0), 50, 50)
+        Click(c.DiagramView1, 100, 100)
+        Dim start = New Point(CInt(node.Bounds.Left), CInt(node.Bounds.Top))
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Right))
+        Assert.Equal(start.X + 1, node.Bounds.Left, 3)
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Down))
+        Assert.Equal(start.Y + 1, node.Bounds.Top, 3)
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Left))
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Up))
+        Assert.Equal(start, New Point(CInt(node.Bounds.Left), CInt(node.Bounds.Top)))
+        Raise(c.DiagramView1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.Left))
+        Assert.Equal(start.X, node.Bounds.Left, 3)
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J17_Export_writes_the_diagram_as_BMP_JPG_or_PNG()
+        Dim c = NewControl()
+        Drop(c, Component(c, 0), 50, 50)
+        For Each export In {New With {.Name = "EXPORT.BMP", .Magic = New Byte() {&H42, &H4D}},
+                            New With {.Name = "EXPORT.JPG", .Magic = New Byte() {&HFF, &HD8}},
+                            New With {.Name = "EXPORT.PNG", .Magic = New Byte() {&H89, &H50}}}
+            IO.File.Delete(export.Name)
+            WhenShown(Of Form)(
+                Sub(f)
+                    c.SaveFileDialog1.FileName = export.Name
+                    f.Close()
+                End Sub)
+            c.ToolStripButton4.PerformClick()
+            Assert.Equal(export.Magic, IO.File.ReadAllBytes(export.Name).Take(2).ToArray())
+        Next
+        Close(c)
+    End Sub
+
+    <Fact>
+    Sub J20_New_object_from_the_clipboard_image()
+        Dim c = NewControl()
+        Clipboard.SetImage(New Bitmap(40, 30))
+        c.ToolStripButton17.PerformClick()
+        Dim node = CType(c.Diagram1.Nodes.Single(), ShapeNode)
+        ' Mono's X11 clipboard carries no bitmaps, so the image arrives only where the platform hands it over.
+        If Clipboard.GetImage() IsNot Nothing Then Assert.Equal(New Size(40, 30), node.Image.Size)
+        Assert.Equal("Pasted Object", node.Text)
+        Assert.Equal(CType(node.Tag, ShapeTagData).Guid, node.HyperLink)
+        Assert.Equal(MindFusion.Drawing.ImageAlign.TopCenter, node.ImageAlign)
+        Assert.Equal(New PointF(10, 10), node.Bounds.Location)
+        Close(c)
+    End Sub
+End Class
