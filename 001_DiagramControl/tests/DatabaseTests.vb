@@ -99,3 +99,40 @@ Public Class DatabaseTests
         Close(c)
     End Sub
 End Class
+
+Public Class FileRoundTripTests
+    <Fact>
+    Sub J2_Saved_diagram_loads_back_with_its_nodes_links_and_properties()
+        Dim nr = NewApplikationNr()
+        Dim c = NewControl(nr)
+        CType(Field(c, "_connectorList"), ListBox).SelectedIndex = 16
+        c.ToolStripButton5.PerformClick()
+        DragMouse(c.DiagramView1, 150, 150, 50, 50)
+        c.ToolStripButton7.PerformClick()
+        DragMouse(c.DiagramView1, 450, 200, 300, 50)
+        c.ToolStripButton6.PerformClick()
+        DragMouse(c.DiagramView1, 100, 100, 400, 120)
+        Dim shape = CType(c.Diagram1.Nodes(0), ShapeNode)
+        shape.Brush = New MindFusion.Drawing.LinearGradientBrush(Color.Yellow, Color.Green, 30)
+        shape.Text = "Box"
+        shape.TextFormat.Alignment = StringAlignment.Far
+        CType(c.Diagram1.Nodes(1), ContainerNode).Caption = "Zone"
+        c.Diagram1.Links(0).Text = "Daten"
+        c.ToolStripButton1.PerformClick()
+        Close(c)
+
+        Dim back = NewControl(nr)
+        Assert.Equal(2, back.Diagram1.Nodes.Count)
+        Dim shapeBack = CType(back.Diagram1.Nodes(0), ShapeNode)
+        Assert.Equal("Box", shapeBack.Text)
+        Assert.Equal(StringAlignment.Far, shapeBack.TextFormat.Alignment)
+        Assert.Equal(Color.Green.ToArgb(), CType(shapeBack.Brush, MindFusion.Drawing.LinearGradientBrush).LinearColors(1).ToArgb())
+        Assert.Equal(shape.Bounds, shapeBack.Bounds)
+        Assert.Equal("Zone", CType(back.Diagram1.Nodes(1), ContainerNode).Caption)
+        Dim link = back.Diagram1.Links.Single()
+        Assert.Equal(ArrowHead.Triangle, link.HeadShape)
+        Assert.Equal("Daten", link.Text)
+        Assert.Same(shapeBack, link.Origin)
+        Close(back)
+    End Sub
+End Class
