@@ -18,14 +18,17 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub J3_Component_dropped_from_the_tree_becomes_a_node_with_icon_name_and_guid()
+    Sub J3_Component_dragged_from_the_tree_becomes_a_node_with_icon_name_and_guid_and_a_category_does_not_drag()
         Dim c = NewControl()
-        Dim component = c.TreeObjekte.Nodes(0).Nodes(0).Nodes(1)
-        Raise(c.TreeObjekte, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, component.Bounds.X + 2, component.Bounds.Y + 2, 0))
-        Assert.Same(component, c.TreeObjekte.SelectedNode)
-        Dim screen = c.DiagramView1.PointToScreen(New Point(200, 150))
-        Raise(c.DiagramView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.Text, component.ToString), 1, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
-        Dim node = CType(c.Diagram1.Nodes(0), ShapeNode)
+        Dim tree = c.TreeObjekte
+        Dim target = c.DiagramView1.PointToScreen(New Point(300, 200))
+        Dim category = tree.Nodes(0)
+        MouseDrag(tree.PointToScreen(New Point(category.Bounds.X + 5, category.Bounds.Y + 8)), target)
+        Assert.Equal(0, c.Diagram1.Nodes.Count)
+        Dim component = tree.Nodes(0).Nodes(0).Nodes(1)
+        MouseDrag(tree.PointToScreen(New Point(component.Bounds.X + 5, component.Bounds.Y + 8)), target)
+        Assert.Same(component, tree.SelectedNode)
+        Dim node = CType(c.Diagram1.Nodes.Single(), ShapeNode)
         Assert.Equal(component.Text, node.Text)
         Assert.Equal(48, node.Image.Width)
         Assert.True(Guid.TryParse(node.HyperLink, Nothing))

@@ -100,6 +100,17 @@ Module Reach
         Raise(view, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0))
     End Sub
 
+    ''' <summary>Drags with the real mouse, through the X server, from one screen point to another.</summary>
+    Sub MouseDrag(from As Point, target As Point)
+        Dim steps = String.Join(" ", Enumerable.Range(1, 8).Select(Function(i) $"mousemove {from.X + i * 3} {from.Y + i} sleep 0.05"))
+        Shell($"xdotool mousemove {from.X} {from.Y} sleep 0.2 mousedown 1 sleep 0.1 {steps} mousemove {target.X - 5} {target.Y} sleep 0.2 mousemove {target.X} {target.Y} sleep 0.2 mouseup 1", AppWinStyle.Hide, False)
+        Dim until = Date.Now.AddSeconds(4)
+        While Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
     ''' <summary>Holds the real Shift key, through the X server, while action runs.</summary>
     Sub WithShift(c As Control, action As Action)
         c.FindForm().Activate()
