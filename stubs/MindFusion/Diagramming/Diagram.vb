@@ -361,8 +361,8 @@ Namespace Diagramming
             Return Nothing
         End Function
 
-        ''' <summary>The whole diagram from document 0,0 to the far edge of the nodes and the background image.</summary>
-        Public Function CreateImage() As Bitmap
+        ''' <summary>The far edge of the nodes and the background image, in document units from 0,0.</summary>
+        Friend Function Extent() As SizeF
             Dim w As Single = 0, h As Single = 0
             If m_background IsNot Nothing Then
                 w = m_background.Width / PixelsPerUnit
@@ -372,7 +372,13 @@ Namespace Diagramming
                 w = Math.Max(w, n.Bounds.Right)
                 h = Math.Max(h, n.Bounds.Bottom)
             Next
-            Return CreateImage(New RectangleF(0, 0, w + 1, h + 1), 100)
+            Return New SizeF(w, h)
+        End Function
+
+        ''' <summary>The whole diagram from document 0,0 to its extent.</summary>
+        Public Function CreateImage() As Bitmap
+            Dim ext As SizeF = Extent()
+            Return CreateImage(New RectangleF(0, 0, ext.Width + 1, ext.Height + 1), 100)
         End Function
 
         ''' <summary>The document area rect at zoom percent (100: one unit is PixelsPerUnit pixels).</summary>

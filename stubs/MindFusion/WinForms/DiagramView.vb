@@ -109,11 +109,7 @@ Namespace Diagramming.WinForms
         ' Repaints and sizes the scroll area to the background image and the items.
         Private Sub Diagram_Changed(ByVal sender As Object, ByVal e As EventArgs)
             If _diagram IsNot Nothing Then
-                Dim ext As SizeF = SizeF.Empty
-                If _diagram.BackgroundImage IsNot Nothing Then ext = New SizeF(_diagram.BackgroundImage.Width / _diagram.PixelsPerUnit, _diagram.BackgroundImage.Height / _diagram.PixelsPerUnit)
-                For Each n As DiagramNode In _diagram.Nodes
-                    ext = New SizeF(Math.Max(ext.Width, n.Bounds.Right), Math.Max(ext.Height, n.Bounds.Bottom))
-                Next
+                Dim ext As SizeF = _diagram.Extent()
                 Dim px As New Size(CInt(ext.Width * PixelScale), CInt(ext.Height * PixelScale))
                 If px <> AutoScrollMinSize Then AutoScrollMinSize = px
             End If
