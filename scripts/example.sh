@@ -7,8 +7,7 @@ dotnet build 001_DiagramControl/example/Example.vbproj -nologo -v q || exit 1
 dotnet build stubs/SqlServer/SqlServerStandIn.vbproj -nologo -v q || exit 1
 export MONO_IOMAP=all
 export DIAGRAM_SQL_DB=${DIAGRAM_SQL_DB:-$HOME/.diagramcontrol/architektur.db}
-mkdir -p "$(dirname "$DIAGRAM_SQL_DB")" /tmp/diagramcontrol/TEMP
+mkdir -p "$(dirname "$DIAGRAM_SQL_DB")" /tmp/diagramcontrol
 . scripts/sqlserver.sh
-# Save_All writes its snapshot under the upper-cased TempFilePath, so the path given is upper case already.
 exe=$(pwd)/001_DiagramControl/example/bin/Debug/net48/DiagramExample.exe
-cd /tmp/diagramcontrol && mono "$exe" "$DIAGRAM_CONNECTION" TEMP/ "${2:-7}" "${1:-1}"
+cd /tmp/diagramcontrol && mono "$exe" "$DIAGRAM_CONNECTION" /tmp/diagramcontrol/ "${2:-7}" "${1:-1}"

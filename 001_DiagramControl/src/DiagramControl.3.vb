@@ -276,13 +276,13 @@ Partial Public Class DiagramControl
         mybackgroundfoto = Diagram1.CreateImage(New Rectangle(1, 1, bildleft, bildtop), 100)
 
 
-        bildname = UCase(TempFilePath & "Architekturfile.jpg")
+        bildname = TempFilePath & "Architekturfile.jpg"
         mybackgroundfoto.Save(bildname, System.Drawing.Imaging.ImageFormat.Jpeg)
         ' Object data is saved after the image file is written and before it is stored.
         Save_Data()
 
 
-        Save_ImageFile(ApplikationNr, bildname)
+        Save_ImageFile(ApplikationNr, TempFilePath & "Architekturfile.jpg")
 
         ' Dirty is only reset if every step above finished without an exception.
         Diagram1.Dirty = False

@@ -301,17 +301,17 @@ Partial Public Class DiagramControl
         img = Me.Diagram1.CreateImage(New Rectangle(1, 1, Width, height), 100)
         Dim FileFormat As String
         If SaveFileDialog1.FileName <> "" Then
-            ' The path is saved upper-cased. The format is chosen by substring, so a name
-            ' containing more than one of these extensions is saved once per match.
+            ' The format is chosen by substring of the upper-cased name, so a name containing
+            ' more than one of these extensions is saved once per match.
             FileFormat = UCase(Me.SaveFileDialog1.FileName)
             If FileFormat.Contains(".BMP") Then
-                img.Save(FileFormat, System.Drawing.Imaging.ImageFormat.Bmp)
+                img.Save(Me.SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
             If FileFormat.Contains(".JPG") Then
-                img.Save(FileFormat, System.Drawing.Imaging.ImageFormat.Jpeg)
+                img.Save(Me.SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
             End If
             If FileFormat.Contains(".PNG") Then
-                img.Save(FileFormat, System.Drawing.Imaging.ImageFormat.Png)
+                img.Save(Me.SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
             End If
         End If
     End Sub

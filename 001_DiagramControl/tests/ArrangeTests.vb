@@ -92,9 +92,10 @@ Public Class ArrangeTests
     Sub J17_Export_writes_the_diagram_as_BMP_JPG_or_PNG()
         Dim c = NewControl()
         Drop(c, Component(c, 0), 50, 50)
-        For Each export In {New With {.Name = "EXPORT.BMP", .Magic = New Byte() {&H42, &H4D}},
-                            New With {.Name = "EXPORT.JPG", .Magic = New Byte() {&HFF, &HD8}},
-                            New With {.Name = "EXPORT.PNG", .Magic = New Byte() {&H89, &H50}}}
+        Dim folder = LowerCaseFolder()
+        For Each export In {New With {.Name = folder & "plan.bmp", .Magic = New Byte() {&H42, &H4D}},
+                            New With {.Name = folder & "plan.jpg", .Magic = New Byte() {&HFF, &HD8}},
+                            New With {.Name = folder & "plan.png", .Magic = New Byte() {&H89, &H50}}}
             IO.File.Delete(export.Name)
             WhenShown(Of Form)(
                 Sub(f)

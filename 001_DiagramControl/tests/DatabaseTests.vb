@@ -16,6 +16,7 @@ Public Class DatabaseTests
     Sub J21_J2_Save_stores_diagram_snapshot_and_objects_and_a_new_control_loads_them_back()
         Dim nr = NewApplikationNr()
         Dim c = NewControl(nr)
+        c.TempFilePath = LowerCaseFolder()
         Describe(Drop(c, Component(c, 0), 150, 120), "Web")
         Dim second = Drop(c, Component(c, 1), 400, 300)
         Describe(second, "App")

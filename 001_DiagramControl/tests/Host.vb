@@ -18,6 +18,11 @@ Module Host
         Return c
     End Function
 
+    ''' <summary>An absolute, lower-case folder, as a file dialog or a host hands it in.</summary>
+    Function LowerCaseFolder() As String
+        Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "diagramtest")).FullName & IO.Path.DirectorySeparatorChar
+    End Function
+
     Sub Close(c As Control)
         c.FindForm().Dispose()
     End Sub
