@@ -312,19 +312,11 @@ Namespace Diagramming.WinForms
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.KeyCode <> Keys.Delete OrElse DelKeyAction <> DelKeyAction.DeleteSelection OrElse _diagram Is Nothing Then Return
-            Dim links As New List(Of DiagramLink)
-            Dim nodes As New List(Of DiagramNode)
+            ' The selection enumerates a copy, and a removed item leaves the selection as it goes.
             For Each l As DiagramLink In _diagram.Selection.Links
-                links.Add(l)
-            Next
-            For Each n As DiagramNode In _diagram.Selection.Nodes
-                nodes.Add(n)
-            Next
-            _diagram.Selection.Clear()
-            For Each l As DiagramLink In links
                 _diagram.Links.Remove(l)
             Next
-            For Each n As DiagramNode In nodes
+            For Each n As DiagramNode In _diagram.Selection.Nodes
                 _diagram.Nodes.Remove(n)
             Next
         End Sub
