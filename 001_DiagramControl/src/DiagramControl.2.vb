@@ -20,7 +20,7 @@ Partial Public Class DiagramControl
 
     ''' <summary>
     ''' Loads the saved diagram for the given application number. Every failure is swallowed, so a
-    ''' bad number or a missing file leaves the view without any message.
+    ''' bad number or a missing file leaves the view empty without any message.
     ''' </summary>
     Public Property ApplikationNr() As Integer
         Get
@@ -46,6 +46,10 @@ Partial Public Class DiagramControl
                 ToolStripButton9.Checked = True
                 ToolStripButton8.Checked = True
 
+                ' Cleared first, so a failed load leaves an empty, unchanged diagram rather than the
+                ' previous application's.
+                Diagram1.Nodes.Clear()
+                Diagram1.Dirty = False
                 Diagram1.LoadFromFile(Get_Architekturfile(m_applikationnr, ""))
                 Load_Data()
 
@@ -285,8 +289,8 @@ Partial Public Class DiagramControl
     End Sub
 
     ''' <summary>
-    ''' Paints only the row background. The selected row uses a rectangle inset by 1 on every side
-    ''' so the outline stays inside the item bounds.
+    ''' Paints the row background and the item name right of the preview. The selected row uses a
+    ''' rectangle inset by 1 on every side so the outline stays inside the item bounds.
     ''' </summary>
     Private Sub ListBox_DrawItem(ByVal lb As ListBox, ByVal e As DrawItemEventArgs)
         Dim rect As Rectangle = e.Bounds
@@ -312,6 +316,7 @@ Partial Public Class DiagramControl
             white_brush.Dispose()
 
         End If
+        e.Graphics.DrawString(lb.Items(e.Index).ToString, lb.Font, black_brush, text_rc, string_format)
 
 
         black_brush.Dispose()

@@ -27,7 +27,7 @@ Partial Public Class DiagramControl
 
         Dim Layout(3) As MindFusion.Diagramming.ElementTemplate
         ' Outline 100 wide and 2 high in percent of bounds, a thin bar along the top edge.
-        Layout(0) = New MindFusion.Diagramming.LineTemplate(0, 0, 100, 2)
+        Layout(0) = New MindFusion.Diagramming.LineTemplate(0, 0, 100, 0)
         Layout(1) = New MindFusion.Diagramming.LineTemplate(100, 0, 100, 2)
         Layout(2) = New MindFusion.Diagramming.LineTemplate(100, 2, 0, 2)
         Layout(3) = New MindFusion.Diagramming.LineTemplate(0, 2, 0, 0)
@@ -110,7 +110,7 @@ Partial Public Class DiagramControl
                 ' For a node that is not a ShapeNode this cast throws and the catch swallows it,
                 ' so shift-click does nothing on such nodes.
                 clickedNode = e.Node
-                e.Node.EnabledHandles = e.Node.EnabledHandles + 512
+                e.Node.EnabledHandles = e.Node.EnabledHandles Or 512
                 clickedNode.RotateText = True
                 Diagram1.Selection.Nodes.Add(e.Node)
             Else
@@ -168,15 +168,15 @@ Partial Public Class DiagramControl
             Select Case NodeType
                 Case 0, 1, 2
                     MyColorDialog = New frmColorDialog(TmpNode, NodeType, Diagram1)
-                    MyColorDialog.Top = DiagramView1.DocToClient(New Point(e.MousePosition.X, e.MousePosition.Y)).X
-                    MyColorDialog.Left = DiagramView1.DocToClient(New Point(e.MousePosition.X, e.MousePosition.Y)).Y
+                    MyColorDialog.Top = DiagramView1.DocToClient(New Point(e.MousePosition.X, e.MousePosition.Y)).Y
+                    MyColorDialog.Left = DiagramView1.DocToClient(New Point(e.MousePosition.X, e.MousePosition.Y)).X
                     MyColorDialog.ShowDialog()
                 Case 3
                     Dim tmp As ShapeTagData = TmpNode.tag
                     TmpNode.text = tmp.Edit_Attributes()
             End Select
-        Catch
-
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -278,6 +278,7 @@ Partial Public Class DiagramControl
 
         bildname = TempFilePath & "Architekturfile.jpg"
         mybackgroundfoto.Save(bildname, System.Drawing.Imaging.ImageFormat.Jpeg)
+        mybackgroundfoto.Dispose()
         ' Object data is saved after the image file is written and before it is stored.
         Save_Data()
 
@@ -317,8 +318,8 @@ Partial Public Class DiagramControl
                 Update = False
                 Try
 
-                    ' A node whose tag is not a ShapeTagData throws here and is skipped, so it
-                    ' ends up with no object row.
+                    ' A node without a tag, such as a drawn shape, throws at Tag.Guid below and is
+                    ' skipped, so it ends up with no object row.
                     Dim Tag As ShapeTagData = Diagram1.Nodes(i).Tag
                     Dim tmpNode2 As MindFusion.Diagramming.ShapeNode = Diagram1.Nodes(i)
                     nrow = ds.Tables(0).NewRow
@@ -339,7 +340,8 @@ Partial Public Class DiagramControl
                     save_SST(Tag.SST, Tag.Guid)
 
                 Catch ex As Exception
-
+                    ' Any other failure leaves the object's data partly unsaved, so it is shown.
+                    If Diagram1.Nodes(i).Tag IsNot Nothing Then MsgBox(ex.Message)
                 End Try
             End If
         Next
@@ -510,9 +512,9 @@ Partial Public Class DiagramControl
 
                             Update = True
                             Tag.Guid = MyRow.Item("Guid")
-                            ' Name is assigned as is, so a DBNull throws and the catch skips this
-                            ' node. Description goes through ToString, which turns DBNull into an
-                            ' empty string.
+                            ' Name is assigned as is, so a DBNull throws and the catch shows it and
+                            ' skips this node. Description goes through ToString, which turns DBNull
+                            ' into an empty string.
                             Tag.Name = MyRow.Item("Name")
                             Tag.Description = MyRow.Item("Description").ToString
                             Load_db(Tag.DB, Tag.Guid)
@@ -526,7 +528,7 @@ Partial Public Class DiagramControl
                         End If
                     Next
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
             End If
         Next

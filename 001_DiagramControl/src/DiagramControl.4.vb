@@ -147,6 +147,7 @@ Partial Public Class DiagramControl
             End If
         Catch e As Exception
             MsgBox(e.Message)
+            sqlConnection1.Close()
             Return (False)
         End Try
         fs = Nothing
@@ -212,6 +213,7 @@ Partial Public Class DiagramControl
             End If
         Catch e As Exception
             MsgBox(e.Message)
+            sqlConnection1.Close()
             Return (False)
         End Try
         fs = Nothing
@@ -265,6 +267,7 @@ Partial Public Class DiagramControl
             FileStream.Close()
             FileStream = Nothing
         Catch err As Exception
+            sqlConnection1.Close()
             Return ("")
         End Try
         cb = Nothing
@@ -286,9 +289,9 @@ Partial Public Class DiagramControl
     End Sub
 
     Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton4.Click
-        Me.SaveFileDialog1.DefaultExt.Insert(0, "*.png")
+        Me.SaveFileDialog1.DefaultExt = "png"
         Me.SaveFileDialog1.Filter = "BMP-Dateien|*.BMP|JPG-Dateien|*.JPG|PNG-Dateien|*.PNG"
-        Me.SaveFileDialog1.ShowDialog()
+        If Me.SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim img As Image
         Dim Width As Integer
         Dim height As Integer
@@ -296,7 +299,7 @@ Partial Public Class DiagramControl
         ' The integer assignment rounds. A 758-pixel-wide background gives Width 200.
         Width = Me.Diagram1.BackgroundImage.Width / 3.79
         height = Me.Diagram1.BackgroundImage.Height / 3.79
-        ' Renders even when the dialog was cancelled. It needs a background image, or the lines
+        ' Renders only when the dialog was confirmed. It needs a background image, or the lines
         ' above throw.
         img = Me.Diagram1.CreateImage(New Rectangle(1, 1, Width, height), 100)
         Dim FileFormat As String
@@ -314,6 +317,7 @@ Partial Public Class DiagramControl
                 img.Save(Me.SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
             End If
         End If
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -507,7 +511,7 @@ Partial Public Class DiagramControl
                     shape.Font = Me.FontDialog1.Font
             End Select
         Else
-            Me.FontDialog1.ShowDialog()
+            If Me.FontDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
             For Each n In Me.Diagram1.Selection.Nodes
                 ' Nodes without Font or TextColor throw on the late-bound set. The per-node Catch
                 ' lets the remaining nodes still change.

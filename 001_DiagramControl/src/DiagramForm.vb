@@ -25,7 +25,7 @@ Partial Public Class DiagramControl
             Dim form1 As New frmColorDialog(TmpNode, 2, Diagram1)
             form1.ShowDialog()
             If Diagram1.Selection.Nodes.Count > 1 Then
-                For Each nod As ShapeNode In Diagram1.Selection.Nodes
+                For Each nod As DiagramNode In Diagram1.Selection.Nodes
                     nod.Brush = TmpNode.brush
                     nod.ShadowOffsetX = TmpNode.shadowoffsetx
                     nod.ShadowOffsetY = TmpNode.shadowoffsety
@@ -39,7 +39,8 @@ Partial Public Class DiagramControl
 
     Private Sub ToolStripButton17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton17.Click
         Dim pointb As Point
-        pointb = DiagramView1.PointToClient(New Point(selectPoint.X, selectPoint.Y))
+        ' selectPoint is already in view client coordinates (DiagramView1_MouseMove).
+        pointb = New Point(selectPoint.X, selectPoint.Y)
         Dim startPt1 As PointF = DiagramView1.ClientToDoc(New Point(pointb.X, pointb.Y))
         Dim node1 As New ShapeNode(Diagram1)
         Diagram1.Nodes.Add(node1)
@@ -64,7 +65,7 @@ Partial Public Class DiagramControl
         pointc.Y = selectPoint.Y - (Me.Top)
 
         Dim startPt As PointF = DiagramView1.ClientToDoc(pointc)
-        node1.Move(10, 10)
+        node1.Move(startPt1.X, startPt1.Y)
     End Sub
 
     ''' <summary>
@@ -120,7 +121,8 @@ Partial Public Class DiagramControl
     End Sub
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
         DiagramView1.PasteFromClipboard(0, 0)
-        Dim nod As ShapeNode = CType(Diagram1.Selection.Nodes(0), ShapeNode)
+        If Diagram1.Selection.Nodes.Count = 0 Then Exit Sub
+        Dim nod As ShapeNode = TryCast(Diagram1.Selection.Nodes(0), ShapeNode)
 
     End Sub
 
@@ -141,7 +143,7 @@ Partial Public Class DiagramControl
             ' selection, Item(-1) throws and the empty Catch makes the command do nothing. CInt
             ' rounds half to even, so a Top of 12.5 becomes 12.
             Dim MitteHoehe As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top)
-            For Each Nod As ShapeNode In Diagram1.Selection.Nodes
+            For Each Nod As DiagramNode In Diagram1.Selection.Nodes
                 Nod.Move(Nod.Bounds.Left, MitteHoehe)
             Next
         Catch
@@ -154,7 +156,7 @@ Partial Public Class DiagramControl
             ' Aligns left edges to the last selected node's Left, rounded to a whole number by
             ' CInt.
             Dim MitteBreite As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left)
-            For Each Nod As ShapeNode In Diagram1.Selection.Nodes
+            For Each Nod As DiagramNode In Diagram1.Selection.Nodes
                 Nod.Move(MitteBreite, Nod.Bounds.Top)
             Next
         Catch
@@ -164,11 +166,10 @@ Partial Public Class DiagramControl
 
     Private Sub RechtsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RechtsToolStripMenuItem.Click
         Try
-            ' The right edge is the last selected node's Left plus the first selected node's
-            ' width. For example, Left 100 and width 40 give 140, so a node 30 wide moves to Left
-            ' 110.
-            Dim MitteBreite As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left + Diagram1.Selection.Nodes.Item(0).Bounds.Width)
-            For Each Nod As ShapeNode In Diagram1.Selection.Nodes
+            ' The right edge is the last selected node's Left plus its width. For example, Left
+            ' 100 and width 40 give 140, so a node 30 wide moves to Left 110.
+            Dim MitteBreite As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Width)
+            For Each Nod As DiagramNode In Diagram1.Selection.Nodes
                 Nod.Move(MitteBreite - Nod.Bounds.Width, Nod.Bounds.Top)
             Next
         Catch
@@ -178,11 +179,10 @@ Partial Public Class DiagramControl
 
     Private Sub UntenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UntenToolStripMenuItem.Click
         Try
-            ' The bottom edge is the last selected node's Top plus the first selected node's
-            ' height. For example, Top 50 and height 20 give 70, so a node 15 high moves to Top
-            ' 55.
-            Dim MitteHoehe As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top + Diagram1.Selection.Nodes.Item(0).Bounds.Height)
-            For Each Nod As ShapeNode In Diagram1.Selection.Nodes
+            ' The bottom edge is the last selected node's Top plus its height. For example, Top
+            ' 50 and height 20 give 70, so a node 15 high moves to Top 55.
+            Dim MitteHoehe As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Height)
+            For Each Nod As DiagramNode In Diagram1.Selection.Nodes
                 Nod.Move(Nod.Bounds.Left, MitteHoehe - Nod.Bounds.Height)
             Next
         Catch

@@ -46,9 +46,9 @@ Public Class IconHelper
                         liste.ImageIndex = imglst.Images.Count - 1
                         liste.SelectedImageIndex = imglst.Images.Count - 1
                         liste.Tag = r("Type")
-                        ' oldid is taken only from a top-level row that has an icon.
-                        oldid = r("Key")
                     End If
+                    ' Every top-level row becomes the parent that later second-level rows match.
+                    oldid = r("Key")
                 ElseIf r("Type") = "" Then
                     unterliste = liste.Nodes.Add(r("Bezeichnung"))
                     If r("Icon") <> "" Then
@@ -86,6 +86,8 @@ Public Class IconHelper
                             unterunterliste.Tag = r("Type")
                         Catch ex As Exception
                             MsgBox(ex.Message)
+                            ' The row keeps no icon, so its 48px copy is not read either.
+                            Continue For
                         End Try
                     End If
 

@@ -71,7 +71,7 @@ Public Class frmColorDialog
                 Dim bLine As MindFusion.Drawing.SolidBrush = Node.Brush
 
                 ColorPicker4.Color = Node.pen.brush.color
-                ColorPicker1.Color = Node.Pen.Color
+                ColorPicker1.Color = bLine.Color
                 ColorPicker2.Color = Node.Pen.Color
 
                 ColorPicker3.Color = Node.ShadowColor
@@ -214,7 +214,7 @@ Public Class frmColorDialog
         'Bug unter in Demoversion nicht d.selection.items
         Dim Item As Object
         Dim df As MindFusion.Diagramming.ContainerNode
-        Dim n2 As MindFusion.Diagramming.ShapeNode
+        Dim n2 As MindFusion.Diagramming.DiagramNode
         Select Case NodeType
             Case 0
                 For Each Item In d.Selection.Links
@@ -282,7 +282,7 @@ Public Class frmColorDialog
                     Else
                         n2.ShadowOffsetX = 0
                         n2.ShadowOffsetY = 0
-                        Node.ShadowColor = Color.Transparent
+                        n2.ShadowColor = Color.Transparent
                     End If
                 Next
                 If txtText.Enabled = True Then

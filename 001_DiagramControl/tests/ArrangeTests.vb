@@ -28,20 +28,25 @@ Public Class ArrangeTests
     <Fact>
     Sub J13_Selected_nodes_align_to_the_last_selected_one()
         Dim c = NewControl()
-        Dim n = Shapes(c, New Rectangle(50, 60, 100, 80), New Rectangle(250, 120, 60, 40), New Rectangle(400, 200, 80, 100))
+        Dim drawn = Shapes(c, New Rectangle(50, 60, 100, 80), New Rectangle(250, 120, 60, 40), New Rectangle(400, 200, 80, 100))
+        c.ToolStripButton7.PerformClick()
+        DragMouse(c.DiagramView1, 600, 300, 750, 450)
+        c.ToolStripButton8.PerformClick()
+        Dim n As DiagramNode() = {drawn(0), c.Diagram1.Nodes(3), drawn(1), drawn(2)}
         Click(c.DiagramView1, 100, 100)
         WithShift(c, Sub()
+                         Click(c.DiagramView1, 740, 440)
                          Click(c.DiagramView1, 280, 140)
                          Click(c.DiagramView1, 440, 250)
                      End Sub)
         c.ObenToolStripMenuItem.PerformClick()
-        Assert.All(n, Sub(x) Assert.Equal(CInt(n(2).Bounds.Top), x.Bounds.Top, 3))
+        Assert.All(n, Sub(x) Assert.Equal(CInt(n(3).Bounds.Top), x.Bounds.Top, 3))
         c.LinksToolStripMenuItem1.PerformClick()
-        Assert.All(n, Sub(x) Assert.Equal(CInt(n(2).Bounds.Left), x.Bounds.Left, 3))
-        Dim right = CInt(n(2).Bounds.Left + n(0).Bounds.Width)
+        Assert.All(n, Sub(x) Assert.Equal(CInt(n(3).Bounds.Left), x.Bounds.Left, 3))
+        Dim right = CInt(n(3).Bounds.Right)
         c.RechtsToolStripMenuItem.PerformClick()
         Assert.All(n, Sub(x) Assert.Equal(right, x.Bounds.Right, 3))
-        Dim bottom = CInt(n(2).Bounds.Top + n(0).Bounds.Height)
+        Dim bottom = CInt(n(3).Bounds.Bottom)
         c.UntenToolStripMenuItem.PerformClick()
         Assert.All(n, Sub(x) Assert.Equal(bottom, x.Bounds.Bottom, 3))
         Close(c)
@@ -67,6 +72,10 @@ Public Class ArrangeTests
         c.CopyToolStripMenuItem.PerformClick()
         c.PasteToolStripMenuItem.PerformClick()
         Assert.Equal(5, c.Diagram1.Nodes.Count)
+        Click(c.DiagramView1, 900, 600)
+        Clipboard.SetText("kein Diagramm")
+        c.PasteToolStripMenuItem.PerformClick()
+        Assert.Equal(5, c.Diagram1.Nodes.Count)
         Close(c)
     End Sub
 
@@ -88,6 +97,12 @@ Public Class ArrangeTests
         Close(c)
     End Sub
 
+    ''' <summary>Types name into the file dialog's file name box, if given, and presses button.</summary>
+    Private Shared Sub Answer(dialog As Form, name As String, button As String)
+        If name <> "" Then dialog.Controls.OfType(Of ComboBox)().First(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+    End Sub
+
     <Fact>
     Sub J17_Export_writes_the_diagram_as_BMP_JPG_or_PNG()
         Dim c = NewControl()
@@ -97,14 +112,14 @@ Public Class ArrangeTests
                             New With {.Name = folder & "plan.jpg", .Magic = New Byte() {&HFF, &HD8}},
                             New With {.Name = folder & "plan.png", .Magic = New Byte() {&H89, &H50}}}
             IO.File.Delete(export.Name)
-            WhenShown(Of Form)(
-                Sub(f)
-                    c.SaveFileDialog1.FileName = export.Name
-                    f.Close()
-                End Sub)
+            WhenShown(Of Form)(Sub(f) Answer(f, export.Name, "Save"))
             c.ToolStripButton4.PerformClick()
             Assert.Equal(export.Magic, IO.File.ReadAllBytes(export.Name).Take(2).ToArray())
         Next
+        IO.File.Delete(folder & "plan.png")
+        WhenShown(Of Form)(Sub(f) Answer(f, "", "Cancel"))
+        c.ToolStripButton4.PerformClick()
+        Assert.False(IO.File.Exists(folder & "plan.png"))
         Close(c)
     End Sub
 
@@ -112,6 +127,7 @@ Public Class ArrangeTests
     Sub J20_New_object_from_the_clipboard_image()
         Dim c = NewControl()
         Clipboard.SetImage(New Bitmap(40, 30))
+        Raise(c.DiagramView1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 200, 150, 0))
         c.ToolStripButton17.PerformClick()
         Dim node = CType(c.Diagram1.Nodes.Single(), ShapeNode)
         ' Mono's X11 clipboard carries no bitmaps, so the image arrives only where the platform hands it over.
@@ -119,7 +135,7 @@ Public Class ArrangeTests
         Assert.Equal("Pasted Object", node.Text)
         Assert.Equal(CType(node.Tag, ShapeTagData).Guid, node.HyperLink)
         Assert.Equal(MindFusion.Drawing.ImageAlign.TopCenter, node.ImageAlign)
-        Assert.Equal(New PointF(10, 10), node.Bounds.Location)
+        Assert.Equal(c.DiagramView1.ClientToDoc(New Point(200, 150)), node.Bounds.Location)
         Close(c)
     End Sub
 End Class

@@ -49,6 +49,9 @@ Public Class DatabaseTests
         Assert.Equal("REST", tag.SST.Rows(0)("SSTType"))
         Assert.True(reopened.ToolStripButton9.Checked AndAlso reopened.ToolStripButton8.Checked)
         Assert.False(reopened.Diagram1.Dirty)
+        reopened.ApplikationNr = NewApplikationNr()
+        Assert.Equal(0, reopened.Diagram1.Nodes.Count)
+        Assert.False(reopened.Diagram1.Dirty)
         Close(reopened)
     End Sub
 
@@ -85,7 +88,11 @@ Public Class DatabaseTests
     Sub J23_Public_database_calls_store_and_return_the_architecture_file()
         Dim nr = NewApplikationNr()
         Dim c = NewControl()
+        c.ConnectionString &= ";Max Pool Size=1;Connect Timeout=2"
         Assert.Equal("", c.Get_Architekturfile(nr))
+        Using pooled As New SqlClient.SqlConnection(c.ConnectionString)
+            pooled.Open()
+        End Using
         IO.File.WriteAllText("j23.xml", "<erste/>")
         c.Save_Architekturfile(nr, "j23.xml")
         IO.File.WriteAllText("j23.xml", "<zweite/>")

@@ -18,6 +18,26 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Sub J1_Tree_rows_hang_under_their_own_parent_and_a_missing_icon_drops_only_its_row()
+        Dim xml = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location), "Icons", "komponenten.xml")
+        Dim shipped = IO.File.ReadAllText(xml)
+        Dim row = Function(key As Integer, parent As Integer, name As String, icon As String, type As String) _
+            $"<Komponente><Key>{key}</Key><Parentid>{parent}</Parentid><Bezeichnung>{name}</Bezeichnung><Icon>{icon}</Icon><Type>{type}</Type></Komponente>"
+        Try
+            IO.File.WriteAllText(xml, "<Komponenten>" & row(1, 0, "Infrastruktur", "Ordner.ico", "") & row(11, 1, "Server", "Server.ico", "Server") &
+                                 row(2, 0, "Software", "", "") & row(21, 2, "Applikation", "Applikation.ico", "Applikation") &
+                                 row(211, 21, "Alt", "Fehlt.ico", "Applikation") & row(212, 21, "Neu", "Applikation.ico", "Applikation") & "</Komponenten>")
+            Dim tree As New TreeView, small As New ImageList, large As New ImageList
+            Assert.Equal(1, Errors(Sub() Call New Global.DiagramControl.IconHelper().Load_Treeview(tree, small, large)))
+            Assert.Equal("Applikation", tree.Nodes(1).Nodes.Cast(Of TreeNode).Single().Text)
+            Assert.Equal({"Alt", "Neu"}, tree.Nodes(1).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+            Assert.Equal(small.Images.Count, large.Images.Count)
+        Finally
+            IO.File.WriteAllText(xml, shipped)
+        End Try
+    End Sub
+
+    <Fact>
     Sub J3_Component_dragged_from_the_tree_becomes_a_node_with_icon_name_and_guid_and_a_category_does_not_drag()
         Dim c = NewControl()
         Dim tree = c.TreeObjekte

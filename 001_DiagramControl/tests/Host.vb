@@ -43,6 +43,28 @@ Module Host
         timer.Start()
     End Sub
 
+    ''' <summary>Runs action, closing and counting the error messages (message boxes, unhandled-exception dialogs) shown meanwhile.</summary>
+    Function Errors(action As Action) As Integer
+        Dim closed As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If f.Visible AndAlso f.Modal AndAlso (TypeOf f Is ThreadExceptionDialog OrElse f.GetType().Name = "MessageBoxForm") AndAlso closed.Add(f) Then
+                        f.Close()
+                        Return
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+        Return closed.Count
+    End Function
+
     ''' <summary>A fresh application number, so tests sharing the database don't meet.</summary>
     Function NewApplikationNr() As Integer
         Static nr As Integer = CInt(Date.Now.Ticks Mod 100000) * 100

@@ -21,6 +21,7 @@ Public Class PropertiesTests
         WhenShown(Of frmColorDialog)(
             Sub(f)
                 f.ColorPicker4.Color = Color.Red
+                f.ColorPicker1.Color = Color.Yellow
                 f.ComboBox2.Text = "3.00"
                 f.rbdouble.Checked = True
                 f.cboxShadow.Checked = True
@@ -46,6 +47,10 @@ Public Class PropertiesTests
         Assert.Equal(Color.Red.ToArgb(), link.Pen.Color.ToArgb())
         Assert.Equal(ArrowHead.Arrow, link.BaseShape)
         Assert.Equal("Daten", link.Text)
+        WhenShown(Of frmColorDialog)(Sub(f) f.btnOK.PerformClick())
+        c.EigenschaftenToolStripMenuItem.PerformClick()
+        Assert.Equal(Color.Yellow.ToArgb(), CType(link.Brush, MindFusion.Drawing.SolidBrush).Color.ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), link.Pen.Color.ToArgb())
         Close(c)
     End Sub
 
@@ -102,8 +107,16 @@ Public Class PropertiesTests
         Dim c = NewControl()
         Dim first = Drop(c, Component(c, 0), 50, 50)
         Dim second = Drop(c, Component(c, 1), 350, 50)
+        c.ToolStripButton7.PerformClick()
+        DragMouse(c.DiagramView1, 600, 50, 750, 200)
+        c.ToolStripButton8.PerformClick()
+        Dim container = CType(c.Diagram1.Nodes(2), ContainerNode)
         Click(c.DiagramView1, 100, 100)
-        WithShift(c, Sub() Click(c.DiagramView1, 400, 100))
+        WithShift(c, Sub()
+                         Click(c.DiagramView1, 740, 190)
+                         Click(c.DiagramView1, 400, 100)
+                     End Sub)
+        Assert.Equal(3, c.Diagram1.Selection.Nodes.Count)
         WhenShown(Of frmColorDialog)(
             Sub(f)
                 f.cboxGradient.Checked = True
@@ -113,8 +126,8 @@ Public Class PropertiesTests
                 f.ColorPicker3.Color = Color.Gray
                 f.btnOK.PerformClick()
             End Sub)
-        c.DarstellungToolStripMenuItem.PerformClick()
-        For Each node In {first, second}
+        Assert.Equal(0, Errors(Sub() c.DarstellungToolStripMenuItem.PerformClick()))
+        For Each node As DiagramNode In {first, second, container}
             Assert.Equal(Color.Green.ToArgb(), Assert.IsType(Of MindFusion.Drawing.LinearGradientBrush)(node.Brush).LinearColors(1).ToArgb())
             Assert.Equal(1.0F, node.ShadowOffsetY)
             Assert.Equal(Color.Gray.ToArgb(), node.ShadowColor.ToArgb())
@@ -122,27 +135,26 @@ Public Class PropertiesTests
         Close(c)
     End Sub
 
+    ''' <summary>Picks font and colour in the shown font dialog and presses button.</summary>
+    Private Shared Sub Choose(c As Global.DiagramControl.DiagramControl, dialog As Form, font As Font, color As Color, button As String)
+        c.FontDialog1.Font = font
+        c.FontDialog1.Color = color
+        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+    End Sub
+
     <Fact>
     Sub J9_Font_and_colour_go_to_the_clicked_link_or_to_all_selected_nodes()
         Dim c = NewControl()
         Dim link = LinkedComponents(c)
-        WhenShown(Of Form)(
-            Sub(f)
-                c.FontDialog1.Font = New Font(FontFamily.GenericSerif, 14)
-                c.FontDialog1.Color = Color.Red
-                f.Close()
-            End Sub)
+        WhenShown(Of Form)(Sub(f) Choose(c, f, New Font(FontFamily.GenericSerif, 14), Color.Red, "OK"))
         c.ToolStripButton13.PerformClick()
         Assert.Equal(14, link.Font.Size)
         Assert.Equal(Color.Red.ToArgb(), link.TextColor.ToArgb())
         Click(c.DiagramView1, 100, 100)
         WithShift(c, Sub() Click(c.DiagramView1, 400, 100))
-        WhenShown(Of Form)(
-            Sub(f)
-                c.FontDialog1.Font = New Font(FontFamily.GenericSansSerif, 9)
-                c.FontDialog1.Color = Color.Blue
-                f.Close()
-            End Sub)
+        WhenShown(Of Form)(Sub(f) Choose(c, f, New Font(FontFamily.GenericSansSerif, 9), Color.Blue, "OK"))
+        c.SchriftartToolStripMenuItem.PerformClick()
+        WhenShown(Of Form)(Sub(f) Choose(c, f, New Font(FontFamily.GenericMonospace, 20), Color.Green, "Cancel"))
         c.SchriftartToolStripMenuItem.PerformClick()
         For Each node As ShapeNode In c.Diagram1.Nodes
             Assert.Equal(9, node.Font.Size)

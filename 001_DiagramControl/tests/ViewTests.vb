@@ -76,8 +76,10 @@ Public Class ViewTests
         Assert.Equal(0, NodeType(c))
         Assert.Same(c.Diagram1.Links(0), c.Diagram1.Selection.Links.Single())
         Click(view, 100, 100)
+        Dim enabled = c.Diagram1.Nodes(1).EnabledHandles
         WithShift(c, Sub() Click(view, 350, 100))
         Assert.Equal(2, c.Diagram1.Selection.Nodes.Count)
+        Assert.Equal(enabled Or 512, c.Diagram1.Nodes(1).EnabledHandles)
         Close(c)
     End Sub
 
