@@ -100,7 +100,7 @@ Public Class ArrangeTests
     ''' <summary>Types name into the file dialog's file name box, if given, and presses button.</summary>
     Private Shared Sub Answer(dialog As Form, name As String, button As String)
         If name <> "" Then dialog.Controls.OfType(Of ComboBox)().First(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+        Press(dialog, button)
     End Sub
 
     <Fact>

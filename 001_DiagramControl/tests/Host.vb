@@ -127,6 +127,11 @@ Module Reach
         Raise(view, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0))
     End Sub
 
+    ''' <summary>Presses the button captioned text on a Windows Forms common dialog's form.</summary>
+    Sub Press(dialog As Form, text As String)
+        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
+    End Sub
+
     ''' <summary>Drags with the real mouse, through the X server, from one screen point to another.</summary>
     Sub MouseDrag(from As Point, target As Point)
         Dim steps = String.Join(" ", Enumerable.Range(1, 8).Select(Function(i) $"mousemove {from.X + i * 3} {from.Y + i} sleep 0.05"))

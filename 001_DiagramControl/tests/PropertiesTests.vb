@@ -139,7 +139,7 @@ Public Class PropertiesTests
     Private Shared Sub Choose(c As Global.DiagramControl.DiagramControl, dialog As Form, font As Font, color As Color, button As String)
         c.FontDialog1.Font = font
         c.FontDialog1.Color = color
-        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+        Press(dialog, button)
     End Sub
 
     <Fact>
