@@ -12,7 +12,7 @@ Public Class ArrangeTests
     End Function
 
     <Fact>
-    Sub J12_Vordergrund_and_Hintergrund_change_which_node_is_on_top()
+    Sub Vordergrund_and_Hintergrund_change_which_node_is_on_top()
         Dim c = NewControl()
         Dim n = Shapes(c, New Rectangle(50, 50, 100, 100), New Rectangle(100, 100, 100, 100))
         Click(c.DiagramView1, 60, 60)
@@ -26,7 +26,7 @@ Public Class ArrangeTests
     End Sub
 
     <Fact>
-    Sub J13_Selected_nodes_align_to_the_last_selected_one()
+    Sub Selected_nodes_align_to_the_last_selected_one()
         Dim c = NewControl()
         Dim drawn = Shapes(c, New Rectangle(50, 60, 100, 80), New Rectangle(250, 120, 60, 40), New Rectangle(400, 200, 80, 100))
         c.ToolStripButton7.PerformClick()
@@ -53,7 +53,7 @@ Public Class ArrangeTests
     End Sub
 
     <Fact>
-    Sub J14_Copy_and_paste_through_menu_items_and_keys()
+    Sub Copy_and_paste_through_menu_items_and_keys()
         Dim c = NewControl()
         Dim original = Drop(c, Component(c, 0), 50, 50)
         Click(c.DiagramView1, 100, 100)
@@ -80,7 +80,7 @@ Public Class ArrangeTests
     End Sub
 
     <Fact>
-    Sub J15_Arrow_keys_nudge_the_selected_node_by_one_unit()
+    Sub Arrow_keys_nudge_the_selected_node_by_one_unit()
         Dim c = NewControl()
         Dim node = Drop(c, Component(c, 0), 50, 50)
         Click(c.DiagramView1, 100, 100)
@@ -104,7 +104,7 @@ Public Class ArrangeTests
     End Sub
 
     <Fact>
-    Sub J17_Export_writes_the_diagram_as_BMP_JPG_or_PNG()
+    Sub Export_writes_the_diagram_as_BMP_JPG_or_PNG()
         Dim c = NewControl()
         Drop(c, Component(c, 0), 50, 50)
         Dim folder = LowerCaseFolder()
@@ -124,7 +124,7 @@ Public Class ArrangeTests
     End Sub
 
     <Fact>
-    Sub J20_New_object_from_the_clipboard_image()
+    Sub New_object_from_the_clipboard_image()
         Dim c = NewControl()
         Clipboard.SetImage(New Bitmap(40, 30))
         Raise(c.DiagramView1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 200, 150, 0))

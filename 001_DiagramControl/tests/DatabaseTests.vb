@@ -13,7 +13,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Sub J21_J2_Save_stores_diagram_snapshot_and_objects_and_a_new_control_loads_them_back()
+    Sub Save_stores_diagram_snapshot_and_objects_and_a_new_control_loads_them_back()
         Dim nr = NewApplikationNr()
         Dim c = NewControl(nr)
         c.TempFilePath = LowerCaseFolder()
@@ -56,7 +56,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Sub J22_Switching_variant_offers_unsaved_edits_for_saving()
+    Sub Switching_variant_offers_unsaved_edits_for_saving()
         Dim nr = NewApplikationNr()
         Dim c = NewControl(nr)
         c.ToolStripButton10.PerformClick()
@@ -85,7 +85,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Sub J23_Public_database_calls_store_and_return_the_architecture_file()
+    Sub Public_database_calls_store_and_return_the_architecture_file()
         Dim nr = NewApplikationNr()
         Dim c = NewControl()
         c.ConnectionString &= ";Max Pool Size=1;Connect Timeout=2"
@@ -110,7 +110,7 @@ End Class
 
 Public Class FileRoundTripTests
     <Fact>
-    Sub J2_Saved_diagram_loads_back_with_its_nodes_links_and_properties()
+    Sub Saved_diagram_loads_back_with_its_nodes_links_and_properties()
         Dim nr = NewApplikationNr()
         Dim c = NewControl(nr)
         CType(Field(c, "_connectorList"), ListBox).SelectedIndex = 16

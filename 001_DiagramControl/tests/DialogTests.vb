@@ -2,7 +2,7 @@ Imports DiagramControl
 
 Public Class DialogTests
     <Fact>
-    Sub J7_Object_attributes_OK_takes_name_description_and_typed_rows()
+    Sub Object_attributes_OK_takes_name_description_and_typed_rows()
         Dim tag As New ShapeTagData("Webserver")
         WhenShown(Of frmDescription)(
             Sub(f)
@@ -24,7 +24,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Sub J7_Object_attributes_Abbruch_keeps_name_and_description()
+    Sub Object_attributes_Abbruch_keeps_name_and_description()
         Dim tag As New ShapeTagData("Webserver") With {.Description = "alt"}
         WhenShown(Of frmDescription)(
             Sub(f)
@@ -40,7 +40,7 @@ End Class
 
 Public Class DoubleClickTests
     <Fact>
-    Sub J7_Double_click_on_a_component_edits_its_attributes_and_renames_the_node()
+    Sub Double_click_on_a_component_edits_its_attributes_and_renames_the_node()
         Dim c = NewControl()
         Dim node = Drop(c, Component(c, 0), 50, 50)
         Click(c.DiagramView1, 100, 100)

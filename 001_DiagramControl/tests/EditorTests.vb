@@ -2,7 +2,7 @@ Imports MindFusion.Diagramming
 
 Public Class EditorTests
     <Fact>
-    Sub J1_Init_Diagram_sets_up_tree_connectors_library_and_background()
+    Sub Init_Diagram_sets_up_tree_connectors_library_and_background()
         Dim c = NewControl()
         Assert.Equal({"Infrastruktur", "Software", "Integration"}, c.TreeObjekte.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
         Assert.True(c.TreeObjekte.Nodes(0).Nodes(0).Nodes.Count > 0)
@@ -18,7 +18,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub J1_Tree_rows_hang_under_their_own_parent_and_a_missing_icon_drops_only_its_row()
+    Sub Tree_rows_hang_under_their_own_parent_and_a_missing_icon_drops_only_its_row()
         Dim xml = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location), "Icons", "komponenten.xml")
         Dim shipped = IO.File.ReadAllText(xml)
         Dim row = Function(key As Integer, parent As Integer, name As String, icon As String, type As String) _
@@ -38,7 +38,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub J3_Component_dragged_from_the_tree_becomes_a_node_with_icon_name_and_guid_and_a_category_does_not_drag()
+    Sub Component_dragged_from_the_tree_becomes_a_node_with_icon_name_and_guid_and_a_category_does_not_drag()
         Dim c = NewControl()
         Dim tree = c.TreeObjekte
         Dim target = c.DiagramView1.PointToScreen(New Point(300, 200))
@@ -59,7 +59,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub J18_Background_choice_loads_the_file_and_stops_drawing()
+    Sub Background_choice_loads_the_file_and_stops_drawing()
         Dim c = NewControl()
         c.ToolStripComboBox1.SelectedItem = "Background_Image3.png"
         Assert.Equal(New Size(1400, 900), c.Diagram1.BackgroundImage.Size)
@@ -69,7 +69,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub J19_Connector_list_and_style_set_new_links_and_draw_previews()
+    Sub Connector_list_and_style_set_new_links_and_draw_previews()
         Dim c = NewControl()
         Dim list = CType(Field(c, "_connectorList"), ListBox)
         list.SelectedIndex = 13

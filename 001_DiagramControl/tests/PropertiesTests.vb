@@ -15,7 +15,7 @@ Public Class PropertiesTests
     End Function
 
     <Fact>
-    Sub J6_Link_properties_OK_writes_pen_ends_shadow_and_text_and_Abbruch_writes_nothing()
+    Sub Link_properties_OK_writes_pen_ends_shadow_and_text_and_Abbruch_writes_nothing()
         Dim c = NewControl()
         Dim link = LinkedComponents(c)
         WhenShown(Of frmColorDialog)(
@@ -55,7 +55,7 @@ Public Class PropertiesTests
     End Sub
 
     <Fact>
-    Sub J6_Container_and_shape_properties_write_fill_gradient_shadow_and_text_Escape_writes_nothing()
+    Sub Container_and_shape_properties_write_fill_gradient_shadow_and_text_Escape_writes_nothing()
         Dim c = NewControl()
         Dim view = c.DiagramView1
         c.ToolStripButton7.PerformClick()
@@ -103,7 +103,7 @@ Public Class PropertiesTests
     End Sub
 
     <Fact>
-    Sub J8_Darstellung_of_a_component_is_copied_to_the_other_selected_nodes()
+    Sub Darstellung_of_a_component_is_copied_to_the_other_selected_nodes()
         Dim c = NewControl()
         Dim first = Drop(c, Component(c, 0), 50, 50)
         Dim second = Drop(c, Component(c, 1), 350, 50)
@@ -143,7 +143,7 @@ Public Class PropertiesTests
     End Sub
 
     <Fact>
-    Sub J9_Font_and_colour_go_to_the_clicked_link_or_to_all_selected_nodes()
+    Sub Font_and_colour_go_to_the_clicked_link_or_to_all_selected_nodes()
         Dim c = NewControl()
         Dim link = LinkedComponents(c)
         WhenShown(Of Form)(Sub(f) Choose(c, f, New Font(FontFamily.GenericSerif, 14), Color.Red, "OK"))
@@ -164,7 +164,7 @@ Public Class PropertiesTests
     End Sub
 
     <Fact>
-    Sub J10_J11_Text_and_image_alignment_of_the_selected_node()
+    Sub Text_and_image_alignment_of_the_selected_node()
         Dim c = NewControl()
         Dim node = Drop(c, Component(c, 0), 50, 50)
         Click(c.DiagramView1, 100, 100)

@@ -1,6 +1,6 @@
 Public Class SettingsTests
     <Fact>
-    Sub J26_FormReadOnly_disables_the_save_button()
+    Sub FormReadOnly_disables_the_save_button()
         Dim c = NewControl()
         Assert.True(c.ToolStripButton1.Enabled)
         c.FormReadOnly = True
@@ -9,7 +9,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Sub J27_ITSM_Reporting_settings_accessor_gives_the_shared_settings_object()
+    Sub ITSM_Reporting_settings_accessor_gives_the_shared_settings_object()
         Dim accessor = Type.GetType("ITSM_Reporting.My.MySettingsProperty, ITSM_Reporting", True)
         Dim settings = accessor.GetProperty("Settings", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
         Assert.NotNull(settings)

@@ -9,7 +9,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Sub J4_Drawing_modes_form_one_group_and_create_shapes_containers_and_links()
+    Sub Drawing_modes_form_one_group_and_create_shapes_containers_and_links()
         Dim c = NewControl()
         Dim view = c.DiagramView1
         c.ShapesToolStripMenuItem.PerformClick()
@@ -37,7 +37,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Sub J25_J4_Shape_from_the_Symbole_tab_becomes_a_node_and_a_Textbox_gets_text_without_fill()
+    Sub Shape_from_the_Symbole_tab_becomes_a_node_and_a_Textbox_gets_text_without_fill()
         Dim c = NewControl()
         c.Navigator.SelectedIndex = 1
         Dim textbox = c.ShapeListBox1.Shapes.First(Function(s) s.DisplayName = "Textbox")
@@ -54,7 +54,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Sub J5_Click_selects_link_container_shape_or_component_and_shift_click_adds()
+    Sub Click_selects_link_container_shape_or_component_and_shift_click_adds()
         Dim c = NewControl()
         Dim view = c.DiagramView1
         Dim tagged = Drop(c, Component(c, 0), 50, 50)
@@ -84,7 +84,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Sub J16_Zoom_buttons_change_the_scale()
+    Sub Zoom_buttons_change_the_scale()
         Dim c = NewControl()
         Dim before = c.DiagramView1.ClientToDoc(New Point(300, 300))
         c.ToolStripButton3.PerformClick()
@@ -97,7 +97,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Sub J24_Context_menu_items_follow_the_selection_and_Shift_suppresses_it()
+    Sub Context_menu_items_follow_the_selection_and_Shift_suppresses_it()
         Dim c = NewControl()
         Dim view = c.DiagramView1
         Drop(c, Component(c, 0), 50, 50)
