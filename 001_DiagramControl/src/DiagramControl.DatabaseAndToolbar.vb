@@ -85,14 +85,12 @@ Partial Public Class DiagramControl
     ''' error yields False.
     ''' </summary>
     Public Function Save_ImageFile(ByVal Applikationnr As Integer, ByVal iFilename As String)
-        Dim filename As String
         Dim cb As SqlCommandBuilder
         Dim sqlConnection1 As SqlConnection
         Dim adp As SqlDataAdapter
         Dim ds As DataSet
         Dim dr As DataRow
         Dim myStream As Byte()
-        filename = iFilename
         sqlConnection1 = New SqlConnection
         adp = New SqlDataAdapter("select * from ApplikationArchitektur where applikationnr = " & Str(Applikationnr), sqlConnection1)
         ' Never read, but the builder attaches to adp and supplies the INSERT and UPDATE commands
@@ -101,7 +99,7 @@ Partial Public Class DiagramControl
         ds = New DataSet
         ' Reading the file happens before the Try, so file errors reach the caller instead of the
         ' message box.
-        Dim fs As New FileStream(filename, FileMode.OpenOrCreate, FileAccess.Read)
+        Dim fs As New FileStream(iFilename, FileMode.OpenOrCreate, FileAccess.Read)
         ' ReDim takes an upper bound, so a 100-byte file gives a 101-element array. The last
         ' element stays zero. Get_Architekturfile writes only UBound bytes, which drops that
         ' element again on the way out.
@@ -162,19 +160,17 @@ Partial Public Class DiagramControl
     ''' reads back.
     ''' </summary>
     Public Function Save_Architekturfile(ByVal Applikationnr As Integer, ByVal iFilename As String)
-        Dim filename As String
         Dim cb As SqlCommandBuilder
         Dim sqlConnection1 As SqlConnection
         Dim adp As SqlDataAdapter
         Dim ds As DataSet
         Dim dr As DataRow
         Dim myStream As Byte()
-        filename = iFilename
         sqlConnection1 = New SqlConnection
         adp = New SqlDataAdapter("select * from ApplikationArchitektur where  applikationnr = " & Str(Applikationnr), sqlConnection1)
         cb = New SqlCommandBuilder(adp)
         ds = New DataSet
-        Dim fs As New FileStream(filename, FileMode.OpenOrCreate, FileAccess.Read)
+        Dim fs As New FileStream(iFilename, FileMode.OpenOrCreate, FileAccess.Read)
         ReDim myStream(fs.Length)
         fs.Read(myStream, 0, fs.Length())
         fs.Close()
@@ -295,7 +291,6 @@ Partial Public Class DiagramControl
         Dim img As Image
         Dim Width As Integer
         Dim height As Integer
-        Dim clientRec As New RectangleF(Me.DiagramView1.Top, Me.DiagramView1.Left, Me.Diagram1.BackgroundImage.Width, Me.Diagram1.BackgroundImage.Height)
         ' The integer assignment rounds. A 758-pixel-wide background gives Width 200.
         Width = Me.Diagram1.BackgroundImage.Width / 3.79
         height = Me.Diagram1.BackgroundImage.Height / 3.79
@@ -326,10 +321,6 @@ Partial Public Class DiagramControl
     Private Sub ToolStripComboBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
         Me.Diagram1.BackgroundImage = icons.Load_Backgroundimage(Me.ToolStripComboBox1.Text)
         Me.DiagramView1.Refresh()
-    End Sub
-
-    Private Sub ToolStripSplitButton1_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
     End Sub
 
     ''' <summary>

@@ -127,14 +127,6 @@ Partial Public Class DiagramControl
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
         Diagram1.Dirty = False
-        Try
-
-
-        Catch ex As Exception
-
-        End Try
-
-
     End Sub
 
     ''' <summary>
@@ -177,11 +169,6 @@ Partial Public Class DiagramControl
 
         ' Outside the Try so that every BeginUpdate is paired with an EndUpdate.
         TreeObjekte.EndUpdate()
-        Try
-
-        Catch
-        End Try
-
 
         Diagram1.Nodes.Clear()
         Diagram1.Links.Clear()

@@ -39,16 +39,12 @@ Partial Public Class DiagramControl
     Private Sub DiagramView1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DiagramView1.DragDrop
         ' Drops are ignored while the second navigator tab is shown.
         If Navigator.SelectedIndex = 1 Then Exit Sub
-        Try
-        Catch
-
-        End Try
         Dim newNode As MindFusion.Diagramming.ShapeNode
         ' e.X and e.Y are screen coordinates. They are turned into view client coordinates, then
         ' document coordinates.
         Dim pt2 As Drawing.Point = New Drawing.Point(e.X, e.Y)
         Dim pta As Drawing.Point = DiagramView1.PointToClient(pt2)
-        Dim PosInDoc As Drawing.PointF = DiagramView1.ClientToDoc(New Drawing.Point(pta.X, pta.Y))
+        Dim PosInDoc As Drawing.PointF = DiagramView1.ClientToDoc(pta)
 
         newNode = New MindFusion.Diagramming.ShapeNode(Me.Diagram1)
         Diagram1.Nodes.Add(newNode)
@@ -65,7 +61,6 @@ Partial Public Class DiagramControl
         ' HyperLink after the diagram file is reloaded.
         newNode.HyperLink = newTag.Guid
         newNode.Text = newTag.Name
-        newNode.Tag = newTag
         newNode.Shape = news()
         newNode.Shape.Id = newTag.Guid
 
@@ -74,11 +69,6 @@ Partial Public Class DiagramControl
         newNode.ShadowOffsetX = 0
         newNode.ShadowOffsetY = 0
         newNode.ShadowColor = Color.Transparent
-        Dim Locationpoint As Drawing.Point
-        Locationpoint.X = e.X - (Me.Left + Navigator.Width)
-        Locationpoint.Y = e.Y - Me.Top
-        Dim DocMousePos As PointF = DiagramView1.ClientToDoc(Locationpoint)
-        newNode.Move(DocMousePos.X, DocMousePos.Y)
         newNode.Move(PosInDoc.X, PosInDoc.Y)
 
     End Sub
@@ -262,15 +252,9 @@ Partial Public Class DiagramControl
         Diagram1.SaveToFile(TempFilePath & "Architekturfile.xml")
         Save_Architekturfile(ApplikationNr, TempFilePath & "Architekturfile.xml")
 
-        Dim rectangle As RectangleF
-        rectangle.X = Me.DiagramView1.Top
-        rectangle.Y = Me.DiagramView1.Left
-        ' Diagram1.BackgroundImage must be set, or this line throws and nothing after the diagram
-        ' file is saved.
-        rectangle.Width = Diagram1.BackgroundImage.Width
-        rectangle.Height = Diagram1.BackgroundImage.Height
         ' Width and height of the snapshot area are the background size divided by 3.79. A 1000 by
-        ' 600 background gives 264 by 158 after Integer rounding.
+        ' 600 background gives 264 by 158 after Integer rounding. Diagram1.BackgroundImage must be
+        ' set, or this throws and nothing after the diagram file is saved.
         bildleft = Diagram1.BackgroundImage.Width / 3.79
         bildtop = Diagram1.BackgroundImage.Height / 3.79
         mybackgroundfoto = Diagram1.CreateImage(New Rectangle(1, 1, bildleft, bildtop), 100)
@@ -310,18 +294,14 @@ Partial Public Class DiagramControl
         For Each MyRow In ds.Tables(0).Rows()
             MyRow.Delete()
         Next
-        Dim Update As Boolean
-        Update = False
 
         For i As Integer = 0 To Diagram1.Nodes.Count - 1
             If Diagram1.Nodes(i).ToString.IndexOf("ShapeNode") > 0 Then
-                Update = False
                 Try
 
                     ' A node without a tag, such as a drawn shape, throws at Tag.Guid below and is
                     ' skipped, so it ends up with no object row.
                     Dim Tag As ShapeTagData = Diagram1.Nodes(i).Tag
-                    Dim tmpNode2 As MindFusion.Diagramming.ShapeNode = Diagram1.Nodes(i)
                     nrow = ds.Tables(0).NewRow
                     nrow.Item("Applikationnr") = ApplikationNr
                     nrow.Item("Guid") = Tag.Guid
@@ -370,8 +350,6 @@ Partial Public Class DiagramControl
         For Each MyRow In ds.Tables(0).Rows()
             MyRow.Delete()
         Next
-        Dim Update As Boolean
-        Update = False
         For Each MyRow In data.Rows()
             nrow = ds.Tables(0).NewRow
             nrow.Item("Guid") = guid
@@ -403,8 +381,6 @@ Partial Public Class DiagramControl
         For Each MyRow In ds.Tables(0).Rows()
             MyRow.Delete()
         Next
-        Dim Update As Boolean
-        Update = False
         For Each MyRow In data.Rows()
             nrow = ds.Tables(0).NewRow
             nrow.Item("Guid") = guid
@@ -434,8 +410,6 @@ Partial Public Class DiagramControl
         For Each MyRow In ds.Tables(0).Rows()
             MyRow.Delete()
         Next
-        Dim Update As Boolean
-        Update = False
         For Each MyRow In data.Rows()
             nrow = ds.Tables(0).NewRow
             nrow.Item("Guid") = guid
@@ -465,8 +439,6 @@ Partial Public Class DiagramControl
         For Each MyRow In ds.Tables(0).Rows()
             MyRow.Delete()
         Next
-        Dim Update As Boolean
-        Update = False
         For Each MyRow In data.Rows()
             nrow = ds.Tables(0).NewRow
             nrow.Item("Guid") = guid
@@ -493,12 +465,8 @@ Partial Public Class DiagramControl
         da.Fill(ds, "ArcObject")
         Dim MyRow As DataRow
 
-        Dim Update As Boolean
-        Update = False
-
         For i As Integer = 0 To Diagram1.Nodes.Count - 1
             If Diagram1.Nodes(i).ToString.IndexOf("ShapeNode") > 0 Then
-                Update = False
                 Try
 
                     Dim tmpNode2 As MindFusion.Diagramming.ShapeNode = Diagram1.Nodes(i)
@@ -510,7 +478,6 @@ Partial Public Class DiagramControl
                             ' are then overwritten from the stored row.
                             Dim Tag As New ShapeTagData(tmpNode2.Text)
 
-                            Update = True
                             Tag.Guid = MyRow.Item("Guid")
                             ' Name is assigned as is, so a DBNull throws and the catch shows it and
                             ' skips this node. Description goes through ToString, which turns DBNull

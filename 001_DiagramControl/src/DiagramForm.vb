@@ -38,10 +38,8 @@ Partial Public Class DiagramControl
     End Sub
 
     Private Sub ToolStripButton17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton17.Click
-        Dim pointb As Point
         ' selectPoint is already in view client coordinates (DiagramView1_MouseMove).
-        pointb = New Point(selectPoint.X, selectPoint.Y)
-        Dim startPt1 As PointF = DiagramView1.ClientToDoc(New Point(pointb.X, pointb.Y))
+        Dim startPt1 As PointF = DiagramView1.ClientToDoc(selectPoint)
         Dim node1 As New ShapeNode(Diagram1)
         Diagram1.Nodes.Add(node1)
         ' Clipboard.GetData returns Nothing when no bitmap is on the clipboard, and the node is
@@ -57,14 +55,9 @@ Partial Public Class DiagramControl
         node1.Shape = news()
         node1.Brush = New MindFusion.Drawing.SolidBrush(Color.White)
         ' Zero offsets and a transparent colour give the pasted node no visible shadow.
-        node1.ShadowOffsetX = CType(0, Single)
-        node1.ShadowOffsetY = CType(0, Single)
+        node1.ShadowOffsetX = 0
+        node1.ShadowOffsetY = 0
         node1.ShadowColor = Color.Transparent
-        Dim pointc As Point
-        pointc.X = selectPoint.X - (Me.Left + Navigator.Width)
-        pointc.Y = selectPoint.Y - (Me.Top)
-
-        Dim startPt As PointF = DiagramView1.ClientToDoc(pointc)
         node1.Move(startPt1.X, startPt1.Y)
     End Sub
 
@@ -121,9 +114,6 @@ Partial Public Class DiagramControl
     End Sub
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
         DiagramView1.PasteFromClipboard(0, 0)
-        If Diagram1.Selection.Nodes.Count = 0 Then Exit Sub
-        Dim nod As ShapeNode = TryCast(Diagram1.Selection.Nodes(0), ShapeNode)
-
     End Sub
 
     Private Sub ToolStripComboBox1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.Click

@@ -213,7 +213,6 @@ Public Class frmColorDialog
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         'Bug unter in Demoversion nicht d.selection.items
         Dim Item As Object
-        Dim df As MindFusion.Diagramming.ContainerNode
         Dim n2 As MindFusion.Diagramming.DiagramNode
         Select Case NodeType
             Case 0
@@ -247,7 +246,6 @@ Public Class frmColorDialog
             Case 1
                 'Container
                 Node.Pen = New MindFusion.Drawing.Pen(New MindFusion.Drawing.SolidBrush(ColorPicker4.Color), ComboBox2.Text)
-                df = New MindFusion.Diagramming.ContainerNode
                 If cboxGradient.Checked Then
                     ' Gradient at a fixed angle of 30 degrees. The preview draws at 2 degrees, so
                     ' the preview shows the colours but not the saved angle.
