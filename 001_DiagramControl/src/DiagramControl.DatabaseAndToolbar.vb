@@ -318,7 +318,7 @@ Partial Public Class DiagramControl
     ''' <summary>
     ''' The background is reloaded by the combo box text on every selection change.
     ''' </summary>
-    Private Sub ToolStripComboBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
+    Private Sub ToolStripComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
         Me.Diagram1.BackgroundImage = icons.Load_Backgroundimage(Me.ToolStripComboBox1.Text)
         Me.DiagramView1.Refresh()
     End Sub

@@ -403,15 +403,15 @@ Partial Public Class DiagramControl
     Private Function GetAppPath() As String
         Dim i As Integer = 0
         Dim Laenge As Integer
-        Dim String1 As String = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace(IO.Path.DirectorySeparatorChar, "\")
+        Dim Pfad As String = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace(IO.Path.DirectorySeparatorChar, "\")
 
         Do
-            i = InStr(i + 1, String1, "\", CompareMethod.Text)
+            i = InStr(i + 1, Pfad, "\", CompareMethod.Text)
             If i = 0 Then
-                If Strings.Right(Mid(String1, 1, Laenge), 1) <> "\" Then
-                    Return Mid(String1, 1, Laenge) + "\"
+                If Strings.Right(Mid(Pfad, 1, Laenge), 1) <> "\" Then
+                    Return Mid(Pfad, 1, Laenge) + "\"
                 Else
-                    Return Mid(String1, 1, Laenge)
+                    Return Mid(Pfad, 1, Laenge)
                 End If
 
             Else

@@ -4,7 +4,7 @@ Partial Public Class DiagramControl
     ' 0=Link, 1=Container, 2=SHape
 
 
-    Private Function news() As MindFusion.Diagramming.Shape
+    Private Function New_ObjectShape() As MindFusion.Diagramming.Shape
         ' Coordinates are percentages of the node's bounds. The outer set is the full square. The
         ' inner set spans 5 to 95 across and 71 to 95 down, leaving the top of the node for the
         ' image that DragDrop aligns TopCenter.
@@ -61,7 +61,7 @@ Partial Public Class DiagramControl
         ' HyperLink after the diagram file is reloaded.
         newNode.HyperLink = newTag.Guid
         newNode.Text = newTag.Name
-        newNode.Shape = news()
+        newNode.Shape = New_ObjectShape()
         newNode.Shape.Id = newTag.Guid
 
 
@@ -149,7 +149,7 @@ Partial Public Class DiagramControl
         Node_Selected = False
     End Sub
 
-    Private Sub diagram_NodeDoubleClicked(ByVal sender As Object, ByVal e As MindFusion.Diagramming.NodeEventArgs) Handles Diagram1.NodeDoubleClicked
+    Private Sub Diagram1_NodeDoubleClicked(ByVal sender As Object, ByVal e As MindFusion.Diagramming.NodeEventArgs) Handles Diagram1.NodeDoubleClicked
         'Zeigt die Eigenschaften an
         Try
 
@@ -206,7 +206,7 @@ Partial Public Class DiagramControl
         selectPoint.X = e.X
         selectPoint.Y = e.Y
     End Sub
-    Private Sub EigenschaftenToolStripMeuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EigenschaftenToolStripMenuItem.Click
+    Private Sub EigenschaftenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EigenschaftenToolStripMenuItem.Click
         Try
             Dim MyColorDialog As frmColorDialog
             Select Case NodeType
@@ -241,10 +241,10 @@ Partial Public Class DiagramControl
 
     End Sub
     Private Sub Save_All()
-        Dim mybackgroundfoto As Drawing.Image
+        Dim snapshot As Drawing.Image
         Dim bildname As String
-        Dim bildleft As Integer
-        Dim bildtop As Integer
+        Dim bildbreite As Integer
+        Dim bildhoehe As Integer
         ' Selection is cleared before the file and image are written.
         Diagram1.Selection.Nodes.Clear()
         Diagram1.Selection.Links.Clear()
@@ -255,14 +255,14 @@ Partial Public Class DiagramControl
         ' Width and height of the snapshot area are the background size divided by 3.79. A 1000 by
         ' 600 background gives 264 by 158 after Integer rounding. Diagram1.BackgroundImage must be
         ' set, or this throws and nothing after the diagram file is saved.
-        bildleft = Diagram1.BackgroundImage.Width / 3.79
-        bildtop = Diagram1.BackgroundImage.Height / 3.79
-        mybackgroundfoto = Diagram1.CreateImage(New Rectangle(1, 1, bildleft, bildtop), 100)
+        bildbreite = Diagram1.BackgroundImage.Width / 3.79
+        bildhoehe = Diagram1.BackgroundImage.Height / 3.79
+        snapshot = Diagram1.CreateImage(New Rectangle(1, 1, bildbreite, bildhoehe), 100)
 
 
         bildname = TempFilePath & "Architekturfile.jpg"
-        mybackgroundfoto.Save(bildname, System.Drawing.Imaging.ImageFormat.Jpeg)
-        mybackgroundfoto.Dispose()
+        snapshot.Save(bildname, System.Drawing.Imaging.ImageFormat.Jpeg)
+        snapshot.Dispose()
         ' Object data is saved after the image file is written and before it is stored.
         Save_Data()
 
@@ -489,7 +489,7 @@ Partial Public Class DiagramControl
                             Load_Virt(Tag.Virt, Tag.Guid)
                             Load_SST(Tag.SST, Tag.Guid)
                             Diagram1.Nodes(i).Tag = Tag
-                            tmpNode2.Shape = news()
+                            tmpNode2.Shape = New_ObjectShape()
                             tmpNode2.HyperLink = Tag.Guid
                             Exit For
                         End If

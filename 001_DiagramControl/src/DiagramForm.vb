@@ -52,7 +52,7 @@ Partial Public Class DiagramControl
         Dim descr As ShapeTagData = CType(node1.Tag, ShapeTagData)
         node1.HyperLink = descr.Guid
         node1.Text = descr.Name
-        node1.Shape = news()
+        node1.Shape = New_ObjectShape()
         node1.Brush = New MindFusion.Drawing.SolidBrush(Color.White)
         ' Zero offsets and a transparent colour give the pasted node no visible shadow.
         node1.ShadowOffsetX = 0
@@ -116,7 +116,7 @@ Partial Public Class DiagramControl
         DiagramView1.PasteFromClipboard(0, 0)
     End Sub
 
-    Private Sub ToolStripComboBox1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.Click
+    Private Sub ToolStripComboBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.Click
         ' The mode buttons behave as a group: exactly one is left checked. DoNothing stops mouse
         ' drags from creating or changing items.
         ToolStripButton5.Checked = False
@@ -132,9 +132,9 @@ Partial Public Class DiagramControl
             ' Aligns every selected node's top edge to the last selected node's top. With an empty
             ' selection, Item(-1) throws and the empty Catch makes the command do nothing. CInt
             ' rounds half to even, so a Top of 12.5 becomes 12.
-            Dim MitteHoehe As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top)
+            Dim Oberkante As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top)
             For Each Nod As DiagramNode In Diagram1.Selection.Nodes
-                Nod.Move(Nod.Bounds.Left, MitteHoehe)
+                Nod.Move(Nod.Bounds.Left, Oberkante)
             Next
         Catch
 
@@ -145,9 +145,9 @@ Partial Public Class DiagramControl
         Try
             ' Aligns left edges to the last selected node's Left, rounded to a whole number by
             ' CInt.
-            Dim MitteBreite As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left)
+            Dim LinkeKante As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left)
             For Each Nod As DiagramNode In Diagram1.Selection.Nodes
-                Nod.Move(MitteBreite, Nod.Bounds.Top)
+                Nod.Move(LinkeKante, Nod.Bounds.Top)
             Next
         Catch
 
@@ -158,9 +158,9 @@ Partial Public Class DiagramControl
         Try
             ' The right edge is the last selected node's Left plus its width. For example, Left
             ' 100 and width 40 give 140, so a node 30 wide moves to Left 110.
-            Dim MitteBreite As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Width)
+            Dim RechteKante As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Left + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Width)
             For Each Nod As DiagramNode In Diagram1.Selection.Nodes
-                Nod.Move(MitteBreite - Nod.Bounds.Width, Nod.Bounds.Top)
+                Nod.Move(RechteKante - Nod.Bounds.Width, Nod.Bounds.Top)
             Next
         Catch
 
@@ -171,9 +171,9 @@ Partial Public Class DiagramControl
         Try
             ' The bottom edge is the last selected node's Top plus its height. For example, Top
             ' 50 and height 20 give 70, so a node 15 high moves to Top 55.
-            Dim MitteHoehe As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Height)
+            Dim Unterkante As Integer = CInt(Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Top + Diagram1.Selection.Nodes.Item(Diagram1.Selection.Nodes.Count - 1).Bounds.Height)
             For Each Nod As DiagramNode In Diagram1.Selection.Nodes
-                Nod.Move(Nod.Bounds.Left, MitteHoehe - Nod.Bounds.Height)
+                Nod.Move(Nod.Bounds.Left, Unterkante - Nod.Bounds.Height)
             Next
         Catch
 
